@@ -705,7 +705,7 @@ Public Class Form1
         tmpDoc = currView.GetDocument
         ' The save prompt comes before LoadPage so that edits to the current page can be written
         ' while that page is still loaded. Answering No moves on without saving.
-        If tmpDoc.isDirty() Then
+        If tmpDoc.isDirty Then
             Me.DialogResult = MessageBox.Show("Do you want to save the modified picture?", "Save", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
             If (Me.DialogResult = DialogResult.Yes) Then
                 currView.Save()
@@ -727,7 +727,7 @@ Public Class Form1
         Dim tmpDoc As AnnoDoc
         currView = CType(ActiveMdiChild, AnnoView)
         tmpDoc = currView.GetDocument
-        If tmpDoc.isDirty() Then
+        If tmpDoc.isDirty Then
             Me.DialogResult = MessageBox.Show("Do you want to save the modified picture?", "Save", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
             If (Me.DialogResult = DialogResult.Yes) Then
                 currView.Save()

@@ -140,6 +140,8 @@ namespace TiffFormBase
 
 		private System.Windows.Forms.Label ByteOrderLabel;
 		protected AxBITIFFLib.AxBITiff BITiff1;
+		/// <summary>The TIFF field types the Add dialog offers, with their codes in the file.</summary>
+		public enum TiffFieldType { TIFF_BYTE = 1, TIFF_ASCII = 2, TIFF_SHORT = 3, TIFF_LONG = 4, TIFF_RATIONAL = 5 }
 		/// <summary>
 		/// These statics hold the tag currently in focus and are shared by every TiffForm instance.
 		/// The handlers fill them just before opening a dialog, and ReturnType writes tagValue and

@@ -1,0 +1,14 @@
+// Base of the stand-ins for the SDK's windowless ActiveX controls (TIFF tags, TWAIN, printing):
+// an AxHost that never creates a window, as there is no ActiveX here.
+using System;
+using System.Windows.Forms;
+
+namespace Stubs
+{
+	public class AxStandIn : AxHost
+	{
+		public AxStandIn() : base(Guid.Empty.ToString()) { }
+
+		protected override void CreateHandle() { }
+	}
+}
