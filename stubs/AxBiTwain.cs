@@ -142,7 +142,10 @@ namespace AxBITWAINLib
 				{
 					case 1: SelectSource(); break;
 					case 2: Acquire(); break;
-					case 4: Clipboard.SetImage(Scan()); break;
+					case 4:
+						Clipboard.SetImage(Scan());
+						Done?.Invoke(this, new _DBiTwainEvents_DoneEvent(0));
+						break;
 					case 5: Batch(); break;
 				}
 			}
