@@ -175,7 +175,7 @@ namespace AxBIDISPLib
 			{
 				case enumScaleMode.DISPLAY_WINDOW: scale = Math.Min(areaW / image.Width, areaH / image.Height); break;
 				case enumScaleMode.DISPLAY_WIDTH: scale = areaW / image.Width; break;
-				case enumScaleMode.DISPLAY_DPI: scale = 96.0 / Math.Max(1, image.HorizontalResolution); break;
+				case enumScaleMode.DISPLAY_DPI: scale = 96.0 / Dibs.Dpi(image).Width; break;
 				default: scale = 1; break;
 			}
 			scale *= ZoomFactor;
@@ -215,7 +215,7 @@ namespace AxBIDISPLib
 			{
 				e.Graphics.FillRectangle(Brushes.White, 0, 0, ClientSize.Width, RulerSize);
 				e.Graphics.FillRectangle(Brushes.White, 0, 0, RulerSize, ClientSize.Height);
-				float step = r.Width / ImageWidth * Math.Max(1, image.HorizontalResolution) / 4;
+				float step = r.Width / ImageWidth * Dibs.Dpi(image).Width / 4;
 				for (int i = 0; step > 1 && r.X + i * step < ClientSize.Width; i++)
 					e.Graphics.DrawLine(Pens.Black, r.X + i * step, RulerSize, r.X + i * step, i % 4 == 0 ? 0 : RulerSize / 2);
 				for (int i = 0; step > 1 && r.Y + i * step < ClientSize.Height; i++)

@@ -202,42 +202,10 @@ namespace AxBITWAINLib
 			}
 			switch ((int)caps[0x0101].Current)
 			{
-				case 0: return Convert(page, PixelFormat.Format1bppIndexed);
-				case 1: return Convert(page, PixelFormat.Format8bppIndexed);
+				case 0: return Pixels.Threshold(page, 128);
+				case 1: return Pixels.GreyImage(Pixels.Grey(page), Dibs.Dpi(page).Width, Dibs.Dpi(page).Height);
 				default: return page;
 			}
-		}
-
-		static Bitmap Convert(Bitmap page, PixelFormat format)
-		{
-			var result = new Bitmap(page.Width, page.Height, format);
-			result.SetResolution(page.HorizontalResolution, page.VerticalResolution);
-			if (format == PixelFormat.Format8bppIndexed)
-			{
-				var palette = result.Palette;
-				for (int i = 0; i < 256; i++)
-					palette.Entries[i] = Color.FromArgb(i, i, i);
-				result.Palette = palette;
-			}
-			var data = result.LockBits(new Rectangle(0, 0, page.Width, page.Height), ImageLockMode.WriteOnly, format);
-			var row = new byte[data.Stride];
-			for (int y = 0; y < page.Height; y++)
-			{
-				Array.Clear(row, 0, row.Length);
-				for (int x = 0; x < page.Width; x++)
-				{
-					var c = page.GetPixel(x, y);
-					int grey = (c.R * 30 + c.G * 59 + c.B * 11) / 100;
-					if (format == PixelFormat.Format8bppIndexed)
-						row[x] = (byte)grey;
-					else if (grey >= 128)
-						row[x >> 3] |= (byte)(0x80 >> (x & 7));
-				}
-				System.Runtime.InteropServices.Marshal.Copy(row, 0, data.Scan0 + y * data.Stride, row.Length);
-			}
-			result.UnlockBits(data);
-			page.Dispose();
-			return result;
 		}
 
 		double UnitsPerInch()

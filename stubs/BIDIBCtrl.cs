@@ -128,6 +128,45 @@ namespace Stubs
 			return true;
 		}
 
+		static Bitmap Turned(Bitmap image, RotateFlipType how)
+		{
+			var copy = (Bitmap)image.Clone();
+			copy.RotateFlip(how);
+			return copy;
+		}
+
+		public int RotateDIB90(int hDib) { return Make(hDib, b => Turned(b, RotateFlipType.Rotate90FlipNone)); }
+		public int RotateDIB180(int hDib) { return Make(hDib, b => Turned(b, RotateFlipType.Rotate180FlipNone)); }
+		public int RotateDIB270(int hDib) { return Make(hDib, b => Turned(b, RotateFlipType.Rotate270FlipNone)); }
+		public int FlipDIBHorizontal(int hDib) { return Make(hDib, b => Turned(b, RotateFlipType.RotateNoneFlipX)); }
+		public int FlipDIBVertical(int hDib) { return Make(hDib, b => Turned(b, RotateFlipType.RotateNoneFlipY)); }
+
+		/// <summary>An 8-bit (or any palette) image as 24-bit; 0 for one of another depth.</summary>
+		public int Convert8to24(int hDib)
+		{
+			var image = Dibs.Get(hDib);
+			return image == null || Dibs.Depth(image) > 8 ? 0 : Dibs.Add(Dibs.To24(image));
+		}
+
+		/// <summary>The image at width x height (method 0: smooth; 1-bit images stay 1-bit).</summary>
+		public int ScaleDIB(int hDib, int method, int width, int height)
+		{
+			if (width < 1 || height < 1)
+				return 0;
+			return Make(hDib, image =>
+			{
+				var scaled = new Bitmap(width, height, PixelFormat.Format24bppRgb);
+				scaled.SetResolution(Dibs.Dpi(image).Width, Dibs.Dpi(image).Height);
+				using (var g = Graphics.FromImage(scaled))
+				{
+					g.InterpolationMode = System.Drawing.Drawing2D.InterpolationMode.HighQualityBicubic;
+					g.PixelOffsetMode = System.Drawing.Drawing2D.PixelOffsetMode.Half;
+					g.DrawImage(image, 0, 0, width, height);
+				}
+				return Dibs.Depth(image) == 1 ? Pixels.Threshold(scaled, 128) : scaled;
+			});
+		}
+
 		public int GetDIBWidth(int hDib) { return Dibs.Get(hDib)?.Width ?? 0; }
 		public int GetDIBHeight(int hDib) { return Dibs.Get(hDib)?.Height ?? 0; }
 		public void DropDIB(int hDib) { Dibs.Drop(hDib); }

@@ -47,11 +47,17 @@ namespace Stubs
 			return b == null ? 0 : Image.GetPixelFormatSize(b.PixelFormat);
 		}
 
+		/// <summary>The image's resolution in dots per inch; 96 where it has none (Mono's new bitmaps).</summary>
+		public static SizeF Dpi(Image image)
+		{
+			return new SizeF(image.HorizontalResolution > 0 ? image.HorizontalResolution : 96, image.VerticalResolution > 0 ? image.VerticalResolution : 96);
+		}
+
 		/// <summary>A 24-bit copy, the form every operation draws on.</summary>
 		public static Bitmap To24(Image source)
 		{
 			var copy = new Bitmap(source.Width, source.Height, PixelFormat.Format24bppRgb);
-			copy.SetResolution(source.HorizontalResolution, source.VerticalResolution);
+			copy.SetResolution(Dpi(source).Width, Dpi(source).Height);
 			using (var g = Graphics.FromImage(copy))
 				g.DrawImage(source, 0, 0, source.Width, source.Height);
 			return copy;

@@ -66,9 +66,10 @@ namespace Stubs
 			{
 				var image = Dibs.Get(pages[next++]);
 				var area = e.MarginBounds;
-				float scale = Math.Min(area.Width / (image.Width * 100f / image.HorizontalResolution), area.Height / (image.Height * 100f / image.VerticalResolution));
+				var dpi = Dibs.Dpi(image);
+				float scale = Math.Min(area.Width / (image.Width * 100f / dpi.Width), area.Height / (image.Height * 100f / dpi.Height));
 				scale = Math.Min(1, scale);
-				e.Graphics.DrawImage(image, area.X, area.Y, image.Width * 100f / image.HorizontalResolution * scale, image.Height * 100f / image.VerticalResolution * scale);
+				e.Graphics.DrawImage(image, area.X, area.Y, image.Width * 100f / dpi.Width * scale, image.Height * 100f / dpi.Height * scale);
 				e.HasMorePages = next < pages.Count;
 			};
 			document.Print();

@@ -64,8 +64,8 @@ namespace Stubs
 				tiff.SetField(TiffTag.COMPRESSION, compression);
 				tiff.SetField(TiffTag.PLANARCONFIG, PlanarConfig.CONTIG);
 				tiff.SetField(TiffTag.ROWSPERSTRIP, b.Height);
-				tiff.SetField(TiffTag.XRESOLUTION, (double)b.HorizontalResolution);
-				tiff.SetField(TiffTag.YRESOLUTION, (double)b.VerticalResolution);
+				tiff.SetField(TiffTag.XRESOLUTION, (double)Dibs.Dpi(b).Width);
+				tiff.SetField(TiffTag.YRESOLUTION, (double)Dibs.Dpi(b).Height);
 				tiff.SetField(TiffTag.RESOLUTIONUNIT, ResUnit.INCH);
 				if (code == 207)
 					tiff.SetField(TiffTag.GROUP3OPTIONS, Group3Opt.ENCODING2D);

@@ -442,20 +442,20 @@ Public Class Form1
                 If tmpView.Tiff.SetUndoLevel(Me.UndoLevel) = 0 Then
                     MsgBox("Error setting undo level for image.", MsgBoxStyle.Exclamation)
                 End If
-            End If
-            ' The image is switched to normal size only when the window is more than half the
-            ' image size in both directions. Example: an 800 by 600 window over a 1200 by 1000
-            ' image gives 0.67 and 0.6, so normal. A 2480 by 3508 image gives 0.32 and 0.17, so it
-            ' keeps its opening mode. A zero image size gives Infinity or NaN in Double division
-            ' rather than an error.
-            iHeight_V = tmpView.Tiff.Height
-            iHeight_P = tmpView.Tiff.ImageHeight
-            l_dY = iHeight_V / iHeight_P
-            iWidth_V = tmpView.Tiff.Width
-            iWidth_P = tmpView.Tiff.ImageWidth
-            l_dX = iWidth_V / iWidth_P
-            If l_dY > 0.5 And l_dX > 0.5 Then
-                ShowNormal()
+                ' The image is switched to normal size only when the window is more than half the
+                ' image size in both directions. Example: an 800 by 600 window over a 1200 by 1000
+                ' image gives 0.67 and 0.6, so normal. A 2480 by 3508 image gives 0.32 and 0.17, so it
+                ' keeps its opening mode. A zero image size gives Infinity or NaN in Double division
+                ' rather than an error. A file that did not load has closed its view: nothing to size.
+                iHeight_V = tmpView.Tiff.Height
+                iHeight_P = tmpView.Tiff.ImageHeight
+                l_dY = iHeight_V / iHeight_P
+                iWidth_V = tmpView.Tiff.Width
+                iWidth_P = tmpView.Tiff.ImageWidth
+                l_dX = iWidth_V / iWidth_P
+                If l_dY > 0.5 And l_dX > 0.5 Then
+                    ShowNormal()
+                End If
             End If
             UpdateMenu()
         End If

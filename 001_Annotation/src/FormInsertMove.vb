@@ -37,7 +37,7 @@ Public Class FormInsertMove
         'Display the maximum page number.
         LabelImgTo.Text = "(1..." & Str(iMaxPage) & ")"
         'Display the maximum page number.
-        TextBoxImgFrom.Text = Str(view.m_nCurrentImage)
+        TextBoxImgFrom.Text = Str(view.m_nCurrentImage + 1)
         'Display the current page number.
         TextBoxImgTo.Text = Str(iMaxPage)
 

@@ -1,0 +1,80 @@
+Imports System.Drawing.Imaging
+Imports BitMiracle.LibTiff.Classic
+
+''' <summary>
+''' Test files, and what another reader (LibTiff.NET, System.Drawing) finds in them.
+''' </summary>
+Public Module Fixture
+    Public Function TempName(ByVal extension As String) As String
+        Return Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & extension)
+    End Function
+
+    ''' <summary>A TIFF of 24-bit pages: page i is 40+i pixels wide, 30 high, grey level 40*(i+1).</summary>
+    Public Function MakeTiff(ByVal pages As Integer, Optional ByVal name As String = Nothing) As String
+        If name Is Nothing Then name = TempName(".tif")
+        Using tiff = BitMiracle.LibTiff.Classic.Tiff.Open(name, "w")
+            For p As Integer = 0 To pages - 1
+                Dim width = 40 + p
+                tiff.SetField(TiffTag.IMAGEWIDTH, width)
+                tiff.SetField(TiffTag.IMAGELENGTH, 30)
+                tiff.SetField(TiffTag.BITSPERSAMPLE, 8)
+                tiff.SetField(TiffTag.SAMPLESPERPIXEL, 3)
+                tiff.SetField(TiffTag.PHOTOMETRIC, Photometric.RGB)
+                tiff.SetField(TiffTag.PLANARCONFIG, PlanarConfig.CONTIG)
+                tiff.SetField(TiffTag.ROWSPERSTRIP, 30)
+                tiff.SetField(TiffTag.COMPRESSION, Compression.LZW)
+                Dim row(width * 3 - 1) As Byte
+                For i As Integer = 0 To row.Length - 1
+                    row(i) = CByte(40 * (p + 1))
+                Next
+                For y As Integer = 0 To 29
+                    tiff.WriteScanline(row, y)
+                Next
+                tiff.WriteDirectory()
+            Next
+        End Using
+        Return name
+    End Function
+
+    ''' <summary>The grey level of each page's first pixel, in page order.</summary>
+    Public Function PageLevels(ByVal name As String) As Integer()
+        Dim levels As New List(Of Integer)
+        Using tiff = BitMiracle.LibTiff.Classic.Tiff.Open(name, "r")
+            Do
+                Dim width = tiff.GetField(TiffTag.IMAGEWIDTH)(0).ToInt()
+                Dim height = tiff.GetField(TiffTag.IMAGELENGTH)(0).ToInt()
+                Dim raster(width * height - 1) As Integer
+                tiff.ReadRGBAImageOriented(width, height, raster, Orientation.TOPLEFT)
+                levels.Add(raster(0) And &HFF)
+            Loop While tiff.ReadDirectory()
+        End Using
+        Return levels.ToArray()
+    End Function
+
+    ''' <summary>A BMP of the depth given (24 or 32), 20 x 10, its left half red.</summary>
+    Public Function MakeBmp(ByVal bits As Integer) As String
+        Dim name = TempName(".bmp")
+        Using image As New Bitmap(20, 10, If(bits = 32, PixelFormat.Format32bppArgb, PixelFormat.Format24bppRgb))
+            Using g = Graphics.FromImage(image)
+                g.Clear(Color.White)
+                g.FillRectangle(Brushes.Red, 0, 0, 10, 10)
+            End Using
+            image.Save(name, ImageFormat.Bmp)
+        End Using
+        Return name
+    End Function
+
+    Public Function StartMain() As Form1
+        Dim main As New Form1()
+        main.Show()
+        Ui.Pump()
+        Return main
+    End Function
+
+    ''' <summary>File > Open with the entry of the Open list given (1 all image formats, 2 all files, 3 TIFF ...).</summary>
+    Public Function OpenFile(ByVal main As Form1, ByVal name As String, Optional ByVal filterIndex As Integer = 3) As AnnoView
+        Ui.ChooseFile(name, filterIndex)
+        main.MenuOpen.PerformClick()
+        Return CType(main.ActiveMdiChild, AnnoView)
+    End Function
+End Module
