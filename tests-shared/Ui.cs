@@ -44,6 +44,8 @@ public static class Ui
 		{
 			if (!form.Modal || !form.Visible || !seen.Add(form))
 				continue;
+			// A dialog shown again (a file dialog kept by its owner) is a new one to answer.
+			form.VisibleChanged += (s, e) => { if (!form.Visible) seen.Remove(form); };
 			var text = form.GetType().GetField("msgbox_text", BindingFlags.NonPublic | BindingFlags.Instance)?.GetValue(form) as string;
 			if (text != null)
 				Messages.Add(text);

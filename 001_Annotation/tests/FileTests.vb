@@ -101,7 +101,7 @@ Public Class FileTests
 
     ''' <summary>The one file that Save As wrote under that name (the dialog adds the entry's extension).</summary>
     Private Shared Function Saved(ByVal name As String) As String
-        Return Directory.GetFiles(Path.GetTempPath(), Path.GetFileName(name) & ".*").Single()
+        Return Directory.GetFiles(Path.GetDirectoryName(name), Path.GetFileName(name) & ".*").Single()
     End Function
 
     <Fact>

@@ -5,8 +5,10 @@ Imports BitMiracle.LibTiff.Classic
 ''' Test files, and what another reader (LibTiff.NET, System.Drawing) finds in them.
 ''' </summary>
 Public Module Fixture
+    ''' <summary>A new name in a folder of its own: the file dialogs draw thumbnails of a folder's images, slowly.</summary>
     Public Function TempName(ByVal extension As String) As String
-        Return Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & extension)
+        Dim folder = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())).FullName
+        Return Path.Combine(folder, "image" & extension)
     End Function
 
     ''' <summary>A TIFF of 24-bit pages: page i is 40+i pixels wide, 30 high, grey level 40*(i+1).</summary>

@@ -35,6 +35,9 @@ Public Module Ui
     Private Sub AnswerDialogs()
         For Each dialog As Form In Application.OpenForms.Cast(Of Form)().ToList()
             If Not dialog.Modal OrElse Not dialog.Visible OrElse Not seen.Add(dialog) Then Continue For
+            ' A dialog shown again (a file dialog kept by its owner) is a new one to answer.
+            Dim shown = dialog
+            AddHandler dialog.VisibleChanged, Sub(s, e) If Not shown.Visible Then seen.Remove(shown)
             Dim field = dialog.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
             Dim text As String = If(field Is Nothing, Nothing, CStr(field.GetValue(dialog)))
             If text IsNot Nothing Then Messages.Add(text)

@@ -11,7 +11,7 @@ public class TiffFormTests
 	/// <summary>A TIFF of 8-bit grey pages (page i is 10+i pixels wide), with a few tags of each type.</summary>
 	static string MakeTiff(bool bigEndian, int pages)
 	{
-		string path = Path.Combine(Path.GetTempPath(), Guid.NewGuid() + ".tif");
+		string path = Path.Combine(Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())).FullName, "image.tif");
 		using (var tiff = Tiff.Open(path, bigEndian ? "wb" : "wl"))
 			for (int p = 0; p < pages; p++)
 			{

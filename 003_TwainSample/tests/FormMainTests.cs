@@ -33,7 +33,7 @@ public class FormMainTests
 
 	static string Temp(string extension)
 	{
-		return Path.Combine(Path.GetTempPath(), Guid.NewGuid() + extension);
+		return Path.Combine(Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())).FullName, "image" + extension);
 	}
 
 	[Fact]
