@@ -189,6 +189,20 @@ namespace AxBIDISPLib
 			return new RectangleF(x, y, w, h);
 		}
 
+		/// <summary>The image with every colour turned to its opposite, as Invert paints it.</summary>
+		static Bitmap Inverted(Bitmap image)
+		{
+			var copy = Dibs.To24(image);
+			var data = copy.LockBits(new Rectangle(0, 0, copy.Width, copy.Height), ImageLockMode.ReadWrite, PixelFormat.Format24bppRgb);
+			var bytes = new byte[data.Stride * copy.Height];
+			System.Runtime.InteropServices.Marshal.Copy(data.Scan0, bytes, 0, bytes.Length);
+			for (int i = 0; i < bytes.Length; i++)
+				bytes[i] = (byte)~bytes[i];
+			System.Runtime.InteropServices.Marshal.Copy(bytes, 0, data.Scan0, bytes.Length);
+			copy.UnlockBits(data);
+			return copy;
+		}
+
 		Point ToImage(Point p)
 		{
 			var r = ImageRectangle();
@@ -205,12 +219,8 @@ namespace AxBIDISPLib
 			if (image == null)
 				return;
 			var r = ImageRectangle();
-			var attributes = new ImageAttributes();
-			if (invert)
-				attributes.SetColorMatrix(new ColorMatrix(new[] {
-					new float[] { -1, 0, 0, 0, 0 }, new float[] { 0, -1, 0, 0, 0 }, new float[] { 0, 0, -1, 0, 0 },
-					new float[] { 0, 0, 0, 1, 0 }, new float[] { 1, 1, 1, 0, 1 } }));
-			e.Graphics.DrawImage(image, Rectangle.Round(r), 0, 0, image.Width, image.Height, GraphicsUnit.Pixel, attributes);
+			using (var shown = invert ? Inverted(image) : null)
+				e.Graphics.DrawImage(shown ?? image, Rectangle.Round(r));
 			if (rulers != enumRulers.DISPLAY_NO_RULERS)
 			{
 				e.Graphics.FillRectangle(Brushes.White, 0, 0, ClientSize.Width, RulerSize);

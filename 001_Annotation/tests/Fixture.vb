@@ -38,6 +38,27 @@ Public Module Fixture
         Return name
     End Function
 
+    ''' <summary>A one-page TIFF of 16 x 16 pixels of the depth given: 1 (black and white), 8 (grey), 24 (RGB) or 32 (RGBA).</summary>
+    Public Function MakeTiffOfDepth(ByVal depth As Integer) As String
+        Dim name = TempName(".tif")
+        Using tiff = BitMiracle.LibTiff.Classic.Tiff.Open(name, "w")
+            Dim samples = Math.Max(1, depth \ 8)
+            tiff.SetField(TiffTag.IMAGEWIDTH, 16)
+            tiff.SetField(TiffTag.IMAGELENGTH, 16)
+            tiff.SetField(TiffTag.BITSPERSAMPLE, If(depth = 1, 1, 8))
+            tiff.SetField(TiffTag.SAMPLESPERPIXEL, samples)
+            tiff.SetField(TiffTag.PHOTOMETRIC, If(samples >= 3, Photometric.RGB, Photometric.MINISBLACK))
+            tiff.SetField(TiffTag.PLANARCONFIG, PlanarConfig.CONTIG)
+            If samples = 4 Then tiff.SetField(TiffTag.EXTRASAMPLES, 1, New Short() {CShort(ExtraSample.UNASSALPHA)})
+            tiff.SetField(TiffTag.ROWSPERSTRIP, 16)
+            Dim row((16 * depth + 7) \ 8 - 1) As Byte
+            For y As Integer = 0 To 15
+                tiff.WriteScanline(row, y)
+            Next
+        End Using
+        Return name
+    End Function
+
     ''' <summary>The grey level of each page's first pixel, in page order.</summary>
     Public Function PageLevels(ByVal name As String) As Integer()
         Dim levels As New List(Of Integer)

@@ -130,6 +130,23 @@ Public Module Ui
         Throw New MissingFieldException(owner.GetType().Name, name)
     End Function
 
+    ''' <summary>A drag with the mouse over the control, from one point to another, as the user makes it.</summary>
+    Public Sub Drag(ByVal target As Control, ByVal fromPoint As Point, ByVal toPoint As Point, Optional ByVal button As MouseButtons = MouseButtons.Left)
+        Dim flags = BindingFlags.NonPublic Or BindingFlags.Instance
+        Dim send = Sub(name As String, at As Point) target.GetType().GetMethod(name, flags).Invoke(target, {New MouseEventArgs(button, 1, at.X, at.Y, 0)})
+        send("OnMouseDown", fromPoint)
+        send("OnMouseMove", New Point((fromPoint.X + toPoint.X) \ 2, (fromPoint.Y + toPoint.Y) \ 2))
+        send("OnMouseMove", toPoint)
+        send("OnMouseUp", toPoint)
+    End Sub
+
+    ''' <summary>What the control shows on the screen.</summary>
+    Public Function Shot(ByVal target As Control) As Bitmap
+        Dim image As New Bitmap(target.Width, target.Height)
+        target.DrawToBitmap(image, New Rectangle(0, 0, target.Width, target.Height))
+        Return image
+    End Function
+
     ''' <summary>Lets the message loop run for a while, as a user's pause would.</summary>
     Public Sub Pump()
         For i As Integer = 1 To 5
