@@ -9,7 +9,7 @@ using System.Runtime.InteropServices;
 namespace Stubs
 {
 	[ComVisible(true), ProgId("BIDIB.BIDIBCtrl.1")]
-	public class BIDIBCtrl
+	public partial class BIDIBCtrl
 	{
 		/// <summary>Reads a picture file through a stream (paths may hold backslashes); null when it is none.</summary>
 		public static Bitmap Read(string file)

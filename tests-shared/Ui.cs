@@ -53,7 +53,11 @@ public static class Ui
 			if (answers.Count > 0)
 			{
 				var answer = answers.Dequeue();
-				form.BeginInvoke((Action)(() => answer(form)));
+				form.BeginInvoke((Action)(() =>
+				{
+					try { answer(form); }
+					catch (Exception e) { unexpected = "answer failed: " + e; form.Close(); }
+				}));
 			}
 			else
 			{

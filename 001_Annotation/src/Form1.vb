@@ -55,7 +55,78 @@ Public Class Form1
         ' This is a 1-based index into the Save As filter list, where 1 is the TIFF entry.
         m_iDefExt = 1
         documentCount = 0
+        ' The filter and clean-up dialogs: the frequency filters under Image, the others under
+        ' Tools.
+        MenuIFilters.MenuItems.AddRange(New MenuItem() {MenuIFourier, MenuIWiener, MenuIInverse})
+        MenuImage.MenuItems.Add(MenuIFilters)
+        MenuTools.MenuItems.AddRange(New MenuItem() {MenuTReplaceImage, MenuTRemoveLines, MenuTRemovePunchHoles})
         UpdateMenu()
+    End Sub
+
+    Friend MenuIFilters As New MenuItem("F&ilters")
+    Friend WithEvents MenuIFourier As New MenuItem("Fourier &Spectrum...")
+    Friend WithEvents MenuIWiener As New MenuItem("&Wiener Filter...")
+    Friend WithEvents MenuIInverse As New MenuItem("&Inverse Filter...")
+    Friend WithEvents MenuTReplaceImage As New MenuItem("Re&place Image...")
+    Friend WithEvents MenuTRemoveLines As New MenuItem("Remove &Lines...")
+    Friend WithEvents MenuTRemovePunchHoles As New MenuItem("Remove Punc&h Holes...")
+
+    Private Sub MenuIFourier_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuIFourier.Click
+        Dim dlg As New FormFourier
+        dlg.pparent = Me
+        dlg.ShowDialog()
+        UpdateMenu()
+    End Sub
+
+    Private Sub MenuIWiener_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuIWiener.Click
+        Dim dlg As New FormWiener
+        dlg.pparent = Me
+        dlg.ShowDialog()
+        UpdateMenu()
+    End Sub
+
+    Private Sub MenuIInverse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuIInverse.Click
+        Dim dlg As New FormFTTInverse
+        dlg.pparent = Me
+        dlg.ShowDialog()
+        UpdateMenu()
+    End Sub
+
+    Private Sub MenuTReplaceImage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuTReplaceImage.Click
+        Dim dlg As New frmAddDIB
+        dlg.pparent = Me
+        dlg.ShowDialog()
+        UpdateMenu()
+    End Sub
+
+    Private Sub MenuTRemoveLines_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuTRemoveLines.Click
+        Dim dlg As New frmlineRemover
+        dlg.ShowDialog()
+        If dlg.bOK Then
+            SetCleanedImage(CreateObject("BIDIB.BIDIBCtrl.1").RemoveLines(CType(ActiveMdiChild, AnnoView).Tiff.hDib, dlg.Percent))
+        End If
+    End Sub
+
+    Private Sub MenuTRemovePunchHoles_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuTRemovePunchHoles.Click
+        Dim dlg As New FormPunchHole
+        dlg.ShowDialog()
+        If dlg.bOK Then
+            SetCleanedImage(CreateObject("BIDIB.BIDIBCtrl.1").RemovePunchHoles(CType(ActiveMdiChild, AnnoView).Tiff.hDib, dlg.iStandard, dlg.iCustom))
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Shows a cleaned image in the active view and marks the document modified; 0 (the
+    ''' operation failed) keeps the old image.
+    ''' </summary>
+    Private Sub SetCleanedImage(ByVal hDib As Integer)
+        Dim currView As AnnoView
+        currView = CType(ActiveMdiChild, AnnoView)
+        If hDib <> 0 Then
+            currView.Tiff.hDib = hDib
+            currView.GetDocument.isDirty = True
+            currView.Tiff.UpdateControl(0, 0, 0, 0)
+        End If
     End Sub
 
     Private Sub AboutHelp()
@@ -1215,7 +1286,7 @@ Public Class Form1
             If Len(dlg.szMaskFile) <> 0 Then
                 l_hMaskDIB = objTemp.LoadDIBFromFile(dlg.szMaskFile)
             End If
-            l_hDestinationDIB = objTemp.CombineDIB(dlg.iOffsetX, dlg.iOffsetX, l_hDestinationDIB, l_hSourceDIB, l_hMaskDIB, dlg.iMode)
+            l_hDestinationDIB = objTemp.CombineDIB(dlg.iOffsetX, dlg.iOffsetY, l_hDestinationDIB, l_hSourceDIB, l_hMaskDIB, dlg.iMode)
             If l_hDestinationDIB > 0 Then
                 Dim tmpDoc As AnnoDoc
                 If ActiveMdiChild Is Nothing Then

@@ -74,6 +74,52 @@ Public Module Fixture
         Return levels.ToArray()
     End Function
 
+    ''' <summary>A 24-bit BMP of that size, white, with what the test draws on it.</summary>
+    Public Function MakeImage(ByVal width As Integer, ByVal height As Integer, ByVal draw As Action(Of Graphics)) As String
+        Dim name = TempName(".bmp")
+        Using image As New Bitmap(width, height, PixelFormat.Format24bppRgb)
+            Using g = Graphics.FromImage(image)
+                g.Clear(Color.White)
+                draw(g)
+            End Using
+            image.Save(name, ImageFormat.Bmp)
+        End Using
+        Return name
+    End Function
+
+    ''' <summary>A one-page grey TIFF of 1 or 8 bits a pixel, at the resolution given, with the level (0..255) of each pixel.</summary>
+    Public Function MakeGreyTiff(ByVal width As Integer, ByVal height As Integer, ByVal bits As Integer, ByVal dpi As Integer, ByVal level As Func(Of Integer, Integer, Integer)) As String
+        Dim name = TempName(".tif")
+        Using tiff = BitMiracle.LibTiff.Classic.Tiff.Open(name, "w")
+            tiff.SetField(TiffTag.IMAGEWIDTH, width)
+            tiff.SetField(TiffTag.IMAGELENGTH, height)
+            tiff.SetField(TiffTag.BITSPERSAMPLE, bits)
+            tiff.SetField(TiffTag.SAMPLESPERPIXEL, 1)
+            tiff.SetField(TiffTag.PHOTOMETRIC, Photometric.MINISBLACK)
+            tiff.SetField(TiffTag.ROWSPERSTRIP, height)
+            tiff.SetField(TiffTag.XRESOLUTION, CDbl(dpi))
+            tiff.SetField(TiffTag.YRESOLUTION, CDbl(dpi))
+            tiff.SetField(TiffTag.RESOLUTIONUNIT, ResUnit.INCH)
+            For y As Integer = 0 To height - 1
+                Dim row((width * bits + 7) \ 8 - 1) As Byte
+                For x As Integer = 0 To width - 1
+                    If bits = 8 Then
+                        row(x) = CByte(level(x, y))
+                    ElseIf level(x, y) >= 128 Then
+                        row(x \ 8) = CByte(row(x \ 8) Or (&H80 >> (x Mod 8)))
+                    End If
+                Next
+                tiff.WriteScanline(row, y)
+            Next
+        End Using
+        Return name
+    End Function
+
+    ''' <summary>The view's image as the clipboard would get it.</summary>
+    Public Function Shown(ByVal view As AnnoView) As Bitmap
+        Return CType(view.Tiff.Picture, Bitmap)
+    End Function
+
     ''' <summary>A BMP of the depth given (24 or 32), 20 x 10, its left half red.</summary>
     Public Function MakeBmp(ByVal bits As Integer) As String
         Dim name = TempName(".bmp")

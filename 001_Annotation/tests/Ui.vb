@@ -45,7 +45,14 @@ Public Module Ui
                 ' Answered after the tick returns, so that a dialog the answer opens is seen too.
                 Dim answer = answers.Dequeue()
                 Dim target = dialog
-                dialog.BeginInvoke(Sub() answer(target))
+                dialog.BeginInvoke(Sub()
+                                       Try
+                                           answer(target)
+                                       Catch e As Exception
+                                           unexpected = "answer failed: " & e.ToString()
+                                           target.Close()
+                                       End Try
+                                   End Sub)
             Else
                 unexpected = "unanswered dialog: " & dialog.Text & " " & text
                 dialog.DialogResult = DialogResult.Cancel
