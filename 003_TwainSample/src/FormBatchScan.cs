@@ -13,7 +13,7 @@ namespace TwainSample
 	{
 		public ComboBox CBCOMPRESSION;
 		public CheckBox CHKSCANMULTIPAGE;
-		private TextBox EDTNUMOFPAGES;
+		private NumericUpDown EDTNUMOFPAGES;
 
 		/// <summary>The compression, as the TWCP_ value the combo box lists in this order.</summary>
 		private static readonly int[] Compressions = { 0, 1, 2, 5 };
@@ -34,9 +34,11 @@ namespace TwainSample
 			label.Text = "Number of pages:";
 			label.Location = new Point(16, 272);
 			label.Size = new Size(110, 20);
-			EDTNUMOFPAGES = new TextBox();
+			// At least one page: the box takes no other value.
+			EDTNUMOFPAGES = new NumericUpDown();
 			EDTNUMOFPAGES.Location = new Point(130, 270);
-			EDTNUMOFPAGES.Text = "1";
+			EDTNUMOFPAGES.Minimum = 1;
+			EDTNUMOFPAGES.Maximum = 9999;
 			Label compLabel = new Label();
 			compLabel.Text = "Compression:";
 			compLabel.Location = new Point(16, 300);
@@ -60,28 +62,12 @@ namespace TwainSample
 			CBCOMPRESSION.SelectedIndex = Math.Max(0, Array.IndexOf(Compressions, ImageComp));
 		}
 
-		/// <summary>
-		/// FormScan's OK has checked the area and the file; the number of pages is checked here,
-		/// and a wrong one keeps the dialog open.
-		/// </summary>
+		/// <summary>FormScan's OK has checked the area and the file; the batch settings are read here.</summary>
 		private void FormBatchScan_FormClosing(object sender, FormClosingEventArgs e)
 		{
 			if (DialogResult != DialogResult.OK)
 				return;
-			try
-			{
-				NumOfPages = Convert.ToInt32(EDTNUMOFPAGES.Text);
-				if (NumOfPages < 1)
-					throw new ArgumentOutOfRangeException();
-			}
-			catch (Exception)
-			{
-				MessageBox.Show("The number of pages must be a whole number above 0.", "TWAIN Sample", MessageBoxButtons.OK);
-				EDTNUMOFPAGES.Focus();
-				DialogResult = DialogResult.None;
-				e.Cancel = true;
-				return;
-			}
+			NumOfPages = (int)EDTNUMOFPAGES.Value;
 			ImageComp = Compressions[CBCOMPRESSION.SelectedIndex];
 			MultiPage = CHKSCANMULTIPAGE.Checked;
 		}

@@ -195,15 +195,14 @@ public class FormMainTests
 		});
 	}
 
-	static Action<Form> Batch(string file, string pages, bool multiPage, Action then = null)
+	static Action<Form> Batch(string file, string pages, bool multiPage)
 	{
 		return dialog =>
 		{
-			Ui.Get<TextBox>(dialog, "EDTNUMOFPAGES").Text = pages;
+			Ui.Get<NumericUpDown>(dialog, "EDTNUMOFPAGES").Value = int.Parse(pages);
 			((FormBatchScan)dialog).CHKSCANMULTIPAGE.Checked = multiPage;
 			Ui.ChooseFile(file);
 			Ui.Click(dialog, "BTNBROWSE");
-			then?.Invoke();
 			Area("1", "1")(dialog);
 		};
 	}
@@ -231,23 +230,6 @@ public class FormMainTests
 			Ui.Press("Yes");
 			ScanWith(form, "RBSWBATCH", Batch(file, "2", false));
 			Assert.Equal(1, Pages(Path.ChangeExtension(file, null) + "2.tif"));
-		});
-	}
-
-	[Fact]
-	public void BatchDialogRefusesAPageCountBelowOne()
-	{
-		Ui.Run(() =>
-		{
-			var form = Start();
-			Ui.Press("Yes");
-			ScanWith(form, "RBSWBATCH", dialog =>
-			{
-				Batch(Temp(".tif"), "0", false, () => Ui.Press("OK"))(dialog);
-				Assert.True(dialog.Visible);
-				Ui.Click(dialog, "BTNCANCEL");
-			});
-			Assert.Equal("The number of pages must be a whole number above 0.", Ui.Messages.Last());
 		});
 	}
 
