@@ -8,7 +8,7 @@ using System.Runtime.InteropServices;
 namespace Stubs
 {
 	[ComVisible(true), ProgId("BITIFF.BITiffCtrl.1")]
-	public class BITiffCtrl
+	public partial class BITiffCtrl
 	{
 		int lastError;
 

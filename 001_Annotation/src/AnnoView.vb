@@ -127,8 +127,8 @@ Public Class AnnoView
         hDib = Me.Tiff.hDib
         bContinue = False
 
-        ' The extension is added only when the name has none. Filters outside 1 to 9, including
-        ' 11, get no extension.
+        ' The extension is added only when the name has none. Filters outside 1 to 9 get no
+        ' extension.
         If (Path.GetExtension(fileName).Length = 0) Then
             Select Case filter
                 Case 1
@@ -276,7 +276,7 @@ Public Class AnnoView
                         Me.Cursor = Cursors.Default
                         Tiff = Nothing
                     End If
-                Case 11
+                Case 9
                     nRes = DialogResult.Yes
                     If (Me.Tiff.ColorDepth > 1) Or Me.Tiff.ImageWidth <> 1728 Then nRes = MsgBox("The image must be Monochrome and 1728 width. Do you want to continue?", MsgBoxStyle.YesNo, "Saving")
                     If nRes = DialogResult.Yes Then

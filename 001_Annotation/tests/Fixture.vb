@@ -142,7 +142,15 @@ Public Module Fixture
 
     ''' <summary>File > Open with the entry of the Open list given (1 all image formats, 2 all files, 3 TIFF ...).</summary>
     Public Function OpenFile(ByVal main As Form1, ByVal name As String, Optional ByVal filterIndex As Integer = 3) As AnnoView
+        Return OpenFile(main, name, filterIndex, New Action(Of Form)() {})
+    End Function
+
+    ''' <summary>File > Open, then the answers to the dialogs that follow.</summary>
+    Public Function OpenFile(ByVal main As Form1, ByVal name As String, ByVal filterIndex As Integer, ByVal ParamArray thenAnswer() As Action(Of Form)) As AnnoView
         Ui.ChooseFile(name, filterIndex)
+        For Each reply In thenAnswer
+            Ui.Answer(reply)
+        Next
         main.MenuOpen.PerformClick()
         Return CType(main.ActiveMdiChild, AnnoView)
     End Function
