@@ -10,5 +10,8 @@ namespace Stubs
 		public AxStandIn() : base(Guid.Empty.ToString()) { }
 
 		protected override void CreateHandle() { }
+
+		/// <summary>The form the control sits on, as the designer sets it (Mono's AxHost has none).</summary>
+		public new ContainerControl ContainingControl { get; set; }
 	}
 }
