@@ -138,15 +138,24 @@ namespace AxBITWAINLib
 			set
 			{
 				ErrorCode = TWCC_SUCCESS;
-				switch (value)
+				try
 				{
-					case 1: SelectSource(); break;
-					case 2: Acquire(); break;
-					case 4:
-						Clipboard.SetImage(Scan());
-						Done?.Invoke(this, new _DBiTwainEvents_DoneEvent(0));
-						break;
-					case 5: Batch(); break;
+					switch (value)
+					{
+						case 1: SelectSource(); break;
+						case 2: Acquire(); break;
+						case 4:
+							Clipboard.SetImage(Scan());
+							Done?.Invoke(this, new _DBiTwainEvents_DoneEvent(0));
+							break;
+						case 5: Batch(); break;
+					}
+				}
+				catch (Exception e) when (e is IOException || e is UnauthorizedAccessException || e is System.Runtime.InteropServices.ExternalException)
+				{
+					// A page that cannot be written (no such folder, no access) ends the scan with an error.
+					ErrorCode = TWCC_BUMMER;
+					TwError?.Invoke(this, new _DBiTwainEvents_TwErrorEvent("Scanning failed:\n" + e.Message));
 				}
 			}
 		}
