@@ -173,9 +173,4 @@ Public Class FilterTests
                End Sub)
     End Sub
 
-    Private Shared Function IsBlack(ByVal view As AnnoView, ByVal x As Integer, ByVal y As Integer) As Boolean
-        Using image = Shown(view)
-            Return image.GetPixel(x, y).R < 128
-        End Using
-    End Function
 End Class

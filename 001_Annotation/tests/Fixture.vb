@@ -115,6 +115,33 @@ Public Module Fixture
         Return name
     End Function
 
+    ''' <summary>Whether the view's image is black at that pixel.</summary>
+    Public Function IsBlack(ByVal view As AnnoView, ByVal x As Integer, ByVal y As Integer) As Boolean
+        Using image = Shown(view)
+            Return image.GetPixel(x, y).R < 128
+        End Using
+    End Function
+
+    ''' <summary>A click on a toolbar button, as the toolbar reports it.</summary>
+    Public Sub PressTool(ByVal main As Form1, ByVal button As ToolBarButton)
+        main.GetType().GetMethod("ToolBar_ButtonClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main, {main.ToolBar, New ToolBarButtonClickEventArgs(button)})
+    End Sub
+
+    ''' <summary>An answer that fills the dialog's boxes from the top (combo boxes by index) and presses OK.</summary>
+    Public Function Fill(ByVal ParamArray values() As Object) As Action(Of Form)
+        Return Sub(dialog)
+                   Dim boxes = Ui.All(dialog).Where(Function(c) TypeOf c Is TextBox OrElse TypeOf c Is ComboBox).OrderBy(Function(c) c.Top).ToList()
+                   For i As Integer = 0 To values.Length - 1
+                       If TypeOf boxes(i) Is ComboBox Then
+                           CType(boxes(i), ComboBox).SelectedIndex = CInt(values(i))
+                       Else
+                           boxes(i).Text = CStr(values(i))
+                       End If
+                   Next
+                   Ui.Button(dialog, "OK").PerformClick()
+               End Sub
+    End Function
+
     ''' <summary>The view's image as the clipboard would get it.</summary>
     Public Function Shown(ByVal view As AnnoView) As Bitmap
         Return CType(view.Tiff.Picture, Bitmap)

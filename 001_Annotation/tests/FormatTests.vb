@@ -25,21 +25,6 @@ Public Class FormatTests
         Return Sub(dialog) Ui.Button(dialog, button).PerformClick()
     End Function
 
-    ''' <summary>Fills the dialog's boxes from the top (combo boxes by index) and presses OK.</summary>
-    Private Shared Function Choose(ByVal ParamArray values() As Object) As Action(Of Form)
-        Return (Sub(dialog)
-                      Dim boxes = Ui.All(dialog).Where(Function(c) TypeOf c Is TextBox OrElse TypeOf c Is ComboBox).OrderBy(Function(c) c.Top).ToList()
-                      For i As Integer = 0 To values.Length - 1
-                          If TypeOf boxes(i) Is ComboBox Then
-                              CType(boxes(i), ComboBox).SelectedIndex = CInt(values(i))
-                          Else
-                              boxes(i).Text = CStr(values(i))
-                          End If
-                      Next
-                      Ui.Button(dialog, "OK").PerformClick()
-                  End Sub)
-    End Function
-
     <Fact>
     Public Sub CalsSavesAndOpensAgainAndAsksAboutColour()
         Ui.Run(Sub()
@@ -72,8 +57,8 @@ Public Class FormatTests
                    Dim main = StartMain()
                    Dim view = OpenFile(main, MonoPage())
                    Dim name = TempName(".raw")
-                   SaveAs(main, name, 5, Choose(scheme))
-                   Dim again = OpenFile(main, name, 6, Choose(scheme), Choose("0", "64", "40", 0, 0))
+                   SaveAs(main, name, 5, Fill(scheme))
+                   Dim again = OpenFile(main, name, 6, Fill(scheme), Fill("0", "64", "40", 0, 0))
                    Assert.Equal(Bits(view), Bits(again))
                    Assert.Equal(name & " - 1:1", again.Text)
                End Sub)
@@ -94,16 +79,16 @@ Public Class FormatTests
                    Dim main = StartMain()
                    Dim view = OpenFile(main, MonoPage())
                    Dim name = TempName(".raw")
-                   SaveAs(main, name, 5, Choose(2))
+                   SaveAs(main, name, 5, Fill(2))
                    Dim data = File.ReadAllBytes(name)
                    Dim odd = data.Length Mod 2 = 1
                    If odd Then data = data.Concat({CByte(0)}).ToArray()
                    ' Seven bytes before the data, the bits of each byte reversed, each pair of bytes swapped.
                    Dim changed = Enumerable.Repeat(CByte(&HAA), 7).Concat(Enumerable.Range(0, data.Length).Select(Function(i) Reversed(data(i Xor 1)))).ToArray()
                    File.WriteAllBytes(name, changed)
-                   Assert.Equal(Bits(view), Bits(OpenFile(main, name, 6, Choose(2), Choose("7", "64", "40", 1, 1))))
+                   Assert.Equal(Bits(view), Bits(OpenFile(main, name, 6, Fill(2), Fill("7", "64", "40", 1, 1))))
                    Dim before = main.MdiChildren.Length
-                   Dim wrong = OpenFile(main, name, 6, Choose(2), Choose("7", "64", "40", 0, 0))
+                   Dim wrong = OpenFile(main, name, 6, Fill(2), Fill("7", "64", "40", 0, 0))
                    Assert.True(main.MdiChildren.Length = before OrElse Bits(wrong) <> Bits(view))
                End Sub)
     End Sub
@@ -115,15 +100,15 @@ Public Class FormatTests
                    Dim view = OpenFile(main, MonoPage())
                    Dim withHeader = TempName(".ica")
                    Dim raw = TempName(".ica")
-                   SaveAs(main, withHeader, 6, Choose(1))
-                   SaveAs(main, raw, 6, Choose(0))
-                   Assert.Equal(Bits(view), Bits(OpenFile(main, withHeader, 7, Choose(1))))
-                   Dim again = OpenFile(main, raw, 7, Choose(0), Choose("0", "64", "40", 0, 0))
+                   SaveAs(main, withHeader, 6, Fill(1))
+                   SaveAs(main, raw, 6, Fill(0))
+                   Assert.Equal(Bits(view), Bits(OpenFile(main, withHeader, 7, Fill(1))))
+                   Dim again = OpenFile(main, raw, 7, Fill(0), Fill("0", "64", "40", 0, 0))
                    Assert.Equal(Bits(view), Bits(again))
                    main.MenuIR180.PerformClick()
-                   Ui.Answer(Choose(0))
+                   Ui.Answer(Fill(0))
                    main.MenuSave.PerformClick()
-                   Dim rotated = OpenFile(main, raw, 7, Choose(0), Choose("0", "64", "40", 0, 0))
+                   Dim rotated = OpenFile(main, raw, 7, Fill(0), Fill("0", "64", "40", 0, 0))
                    Assert.Equal(Bits(again), Bits(rotated))
                End Sub)
     End Sub

@@ -4,12 +4,6 @@ Public Class ImageOpTests
         Return OpenFile(main, MakeImage(20, 10, Sub(g) g.FillRectangle(Brushes.Black, 0, 0, 2, 2)), 4)
     End Function
 
-    Private Shared Function IsBlack(ByVal view As AnnoView, ByVal x As Integer, ByVal y As Integer) As Boolean
-        Using image = Shown(view)
-            Return image.GetPixel(x, y).R < 128
-        End Using
-    End Function
-
     <Fact>
     Public Sub RotateAndFlipMoveTheCorner()
         Ui.Run(Sub()
@@ -57,33 +51,19 @@ Public Class ImageOpTests
                End Sub)
     End Sub
 
-    Private Shared Sub Answer(ByVal ParamArray fields() As String)
-        Ui.Answer(Sub(dialog)
-                      Dim boxes = Ui.All(dialog).Where(Function(c) TypeOf c Is TextBox OrElse TypeOf c Is ComboBox).OrderBy(Function(c) c.Top).ToList()
-                      For i As Integer = 0 To fields.Length - 1
-                          If TypeOf boxes(i) Is ComboBox Then
-                              CType(boxes(i), ComboBox).SelectedIndex = CInt(fields(i))
-                          Else
-                              boxes(i).Text = fields(i)
-                          End If
-                      Next
-                      Ui.Button(dialog, "OK").PerformClick()
-                  End Sub)
-    End Sub
-
     <Fact>
     Public Sub HalftoneScaleAndSkew()
         Ui.Run(Sub()
                    Dim main = StartMain()
                    Dim view = OpenFile(main, MakeGreyTiff(16, 16, 8, 100, Function(x, y) 128))
-                   Answer("0")
+                   Ui.Answer(Fill("0"))
                    main.MenuIHalftone.PerformClick()
                    Assert.Equal(1, view.Tiff.ColorDepth)
                    Using image = Shown(view)
                        Dim whites = Enumerable.Range(0, 256).Count(Function(i) image.GetPixel(i Mod 16, i \ 16).R > 128)
                        Assert.Equal(128, whites)
                    End Using
-                   Answer("40", "8")
+                   Ui.Answer(Fill("40", "8"))
                    main.MenuIScale.PerformClick()
                    Assert.Equal({40, 8}, {view.Tiff.ImageWidth, view.Tiff.ImageHeight})
                    Ui.Answer(Sub(dialog)
@@ -107,20 +87,16 @@ Public Class ImageOpTests
                    ' Specks at (2,2) and (30,30), a 10 x 10 block at (15,2).
                    Dim level = Function(x As Integer, y As Integer) If((x = 2 AndAlso y = 2) OrElse (x = 30 AndAlso y = 30) OrElse (x >= 15 AndAlso x < 25 AndAlso y >= 2 AndAlso y < 12), 0, 255)
                    Dim view = OpenFile(main, MakeGreyTiff(40, 40, 1, 200, level))
-                   Answer("2", "0", "0", "20", "20")
+                   Ui.Answer(Fill("2", "0", "0", "20", "20"))
                    main.MenuICFast.PerformClick()
                    Assert.False(IsBlack(view, 2, 2))
                    Assert.True(IsBlack(view, 30, 30))
-                   Answer("2")
+                   Ui.Answer(Fill("2"))
                    PressTool(main, main.CleanSlowButton)
                    Assert.False(IsBlack(view, 30, 30))
                    Assert.True(IsBlack(view, 20, 5))
                    Assert.Equal(1, view.Tiff.ColorDepth)
                End Sub)
-    End Sub
-
-    Private Shared Sub PressTool(ByVal main As Form1, ByVal button As ToolBarButton)
-        main.GetType().GetMethod("ToolBar_ButtonClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main, {main.ToolBar, New ToolBarButtonClickEventArgs(button)})
     End Sub
 
     Private Shared Sub Combine(ByVal main As Form1, ByVal source As String, ByVal destination As String, ByVal mask As String, ByVal opaque As Boolean)

@@ -48,7 +48,7 @@ Public Class PrintTests
                    main.MenuPrint.PerformClick()
                    Ui.Answer(Sub(dialog) CType(dialog, frmPrinterChoose).button1.PerformClick())
                    main.MenuItem12.PerformClick()
-                   main.GetType().GetMethod("ToolBar_ButtonClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main, {main.ToolBar, New ToolBarButtonClickEventArgs(main.printButton)})
+                   PressTool(main, main.printButton)
                    Dim until = DateTime.Now.AddSeconds(60)
                    While Printed().Except(before).Count() < 2 AndAlso DateTime.Now < until
                        Threading.Thread.Sleep(200)

@@ -30,11 +30,6 @@ Public Class ViewTests
         End Using
     End Function
 
-    ''' <summary>A click on a toolbar button, as the toolbar reports it.</summary>
-    Private Shared Sub PressTool(ByVal main As Form1, ByVal button As ToolBarButton)
-        main.GetType().GetMethod("ToolBar_ButtonClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main, {main.ToolBar, New ToolBarButtonClickEventArgs(button)})
-    End Sub
-
     <Fact>
     Public Sub ViewModesPaintThePageAtTheirScale()
         Ui.Run(Sub()
