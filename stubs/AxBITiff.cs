@@ -12,9 +12,8 @@ namespace AxBITIFFLib
 		int pendingCount;
 		readonly List<long> pending = new List<long>();
 
-		static TiffFile.Entry Find(string file, short page, int tag)
+		static TiffFile.Entry Find(TiffFile tiff, short page, int tag)
 		{
-			var tiff = TiffFile.Load(file);
 			if (page < 0 || page >= tiff.Pages.Count)
 				return null;
 			tiff.Pages[page].Tags.TryGetValue((ushort)tag, out TiffFile.Entry e);
@@ -43,12 +42,12 @@ namespace AxBITIFFLib
 
 		public short GetTagType(string file, short page, int tag)
 		{
-			return (short)(Find(file, page, tag)?.Type ?? 0);
+			return (short)(Find(TiffFile.Load(file), page, tag)?.Type ?? 0);
 		}
 
 		public int GetTagCount(string file, short page, int tag)
 		{
-			return Find(file, page, tag)?.Count ?? 0;
+			return Find(TiffFile.Load(file), page, tag)?.Count ?? 0;
 		}
 
 		public int GetNumericTag(string file, short page, int tag)
@@ -59,13 +58,13 @@ namespace AxBITIFFLib
 		public int getNumericTagValue(string file, short page, int tag, int index)
 		{
 			var tiff = TiffFile.Load(file);
-			var e = Find(file, page, tag);
+			var e = Find(tiff, page, tag);
 			return e == null ? 0 : (int)tiff.Value(e, index);
 		}
 
 		public string GetStringTag(string file, short page, int tag)
 		{
-			var e = Find(file, page, tag);
+			var e = Find(TiffFile.Load(file), page, tag);
 			return e == null ? "" : TiffFile.Text(e);
 		}
 
