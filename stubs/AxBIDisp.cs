@@ -48,6 +48,8 @@ namespace AxBIDISPLib
 		readonly List<long> undo = new List<long>();
 		bool invert;
 		enumRulers rulers;
+		enumScaleMode scaleMode;
+		enumAlignment alignment;
 		Point? pressed;
 		Point current;
 
@@ -94,8 +96,8 @@ namespace AxBIDISPLib
 		public int hDib32 { get; set; }
 		[Browsable(false), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)]
 		public string FileName { get; set; }
-		public enumScaleMode ScaleMode { get; set; }
-		public enumAlignment Alignment { get; set; }
+		public enumScaleMode ScaleMode { get { return scaleMode; } set { scaleMode = value; Invalidate(); } }
+		public enumAlignment Alignment { get { return alignment; } set { alignment = value; Invalidate(); } }
 		public enumMousePointer MousePointer
 		{
 			get { return Cursor == Cursors.Cross ? enumMousePointer.DISPLAY_CROSSHAIR : Cursor == Cursors.SizeAll ? enumMousePointer.DISPLAY_ZOOM : enumMousePointer.DISPLAY_DEFAULT; }

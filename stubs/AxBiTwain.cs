@@ -199,7 +199,8 @@ namespace AxBITWAINLib
 						// The picture stands for a whole page of the scanner's physical size.
 						float sx = source.Width / (float)caps[0x1111].Current, sy = source.Height / (float)caps[0x1112].Current;
 						var from = new RectangleF((float)(left / perInch * sx), (float)(top / perInch * sy), (float)((right - left) / perInch * sx), (float)((bottom - top) / perInch * sy));
-						g.DrawImage(source, new Rectangle(0, 0, width, height), from, GraphicsUnit.Pixel);
+						// By corner points: libgdiplus drops the scaling of a destination rectangle when one axis is 1:1.
+						g.DrawImage(source, new[] { new PointF(0, 0), new PointF(width, 0), new PointF(0, height) }, from, GraphicsUnit.Pixel);
 					}
 				}
 				else
@@ -278,7 +279,8 @@ namespace AxBITWAINLib
 				if (format == 0 || format == 6)
 					TiffPages.Write(name, new List<Bitmap> { scanned[i] }, Code());
 				else
-					scanned[i].Save(name, format == 4 ? ImageFormat.Jpeg : format == 7 ? ImageFormat.Png : ImageFormat.Bmp);
+					using (var stream = File.Create(name))
+						scanned[i].Save(stream, format == 4 ? ImageFormat.Jpeg : format == 7 ? ImageFormat.Png : ImageFormat.Bmp);
 			}
 		}
 

@@ -11,6 +11,9 @@ namespace Stubs
 
 		protected override void CreateHandle() { }
 
+		/// <summary>A windowless control has no mnemonic (Mono's AxHost throws here on every key).</summary>
+		protected override bool ProcessMnemonic(char charCode) { return false; }
+
 		/// <summary>The form the control sits on, as the designer sets it (Mono's AxHost has none).</summary>
 		public new ContainerControl ContainingControl { get; set; }
 	}

@@ -11,14 +11,14 @@ namespace Stubs
 	[ComVisible(true), ProgId("BIDIB.BIDIBCtrl.1")]
 	public partial class BIDIBCtrl
 	{
-		/// <summary>Reads a picture file through a stream (paths may hold backslashes); null when it is none.</summary>
+		/// <summary>Reads a picture file through a stream (paths may hold backslashes), in its own depth; null when it is none.</summary>
 		public static Bitmap Read(string file)
 		{
 			try
 			{
 				using (var stream = File.OpenRead(file))
-				using (var image = Image.FromStream(stream))
-					return new Bitmap(image);
+				using (var image = (Bitmap)Image.FromStream(stream))
+					return image.Clone(new Rectangle(0, 0, image.Width, image.Height), image.PixelFormat);
 			}
 			catch (Exception)
 			{

@@ -113,9 +113,10 @@ Public Class AnnoDoc
                             CurrentView.m_nCurrentImage = 0
                         End If
                     Else
-                        ' This path leaves m_nNumOfPages, m_ImageType and m_nCurrentImage
-                        ' untouched, unlike the path where nCompType is 0.
                         m_hDib = objIcaRaw.DecodeMMRImage(fileName, myICCITTFSU.nCompType, 0, 0, 0, 0, 0)
+                        CurrentView.m_nNumOfPages = 1
+                        CurrentView.m_ImageType = 5
+                        CurrentView.m_nCurrentImage = 0
                     End If
                     objIcaRaw = Nothing
                 End If

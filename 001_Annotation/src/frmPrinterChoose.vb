@@ -47,15 +47,15 @@ abc:
         If pDev = 0 Then
             pDev = AxBIPrint1.BiPrintSetup(comboBox1.Text, False)
         End If
-        ' Hiding instead of closing keeps the form and pDev readable after ShowDialog returns.
-        Me.Hide()
+        ' A modal dialog that is closed is hidden, not disposed: pDev stays readable after ShowDialog returns.
+        Me.Close()
     End Sub
 
     'BUTTON CANCEL
 
     Private Sub button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles button4.Click
         pDev = 0
-        Me.Hide()
+        Me.Close()
     End Sub
 
 

@@ -21,6 +21,9 @@ Public Class FileTests
                    Dim main = StartMain()
                    Dim view = OpenFile(main, MakeBmp(24), 4)
                    Assert.Equal(20, view.Tiff.ImageWidth)
+                   Assert.Equal(24, view.Tiff.ColorDepth)
+                   Assert.True(main.MenuIRotate.Enabled)
+                   Assert.False(main.MenuIC32to24.Enabled)
                    Assert.Equal(0, view.Tiff.hDib32)
                    view = OpenFile(main, MakeBmp(32), 1)
                    Assert.Equal(24, view.Tiff.ColorDepth)
@@ -123,6 +126,15 @@ Public Class FileTests
                    again = OpenFile(main, Saved(name & "3"), 4)
                    Assert.NotEqual(0, again.Tiff.hDib32)
                    Assert.Equal(32, BitConverter.ToInt16(File.ReadAllBytes(Saved(name & "3")), 28))
+                   ' A 1-bit page stays 1-bit.
+                   Dim mono = TempName(".bmp")
+                   Using image As New Bitmap(8, 8, Imaging.PixelFormat.Format1bppIndexed)
+                       image.Save(mono, Imaging.ImageFormat.Bmp)
+                   End Using
+                   Assert.Equal(1, OpenFile(main, mono, 4).Tiff.ColorDepth)
+                   Ui.ChooseFile(name & "4", 2)
+                   main.MenuSaveAs.PerformClick()
+                   Assert.Equal(1, BitConverter.ToInt16(File.ReadAllBytes(Saved(name & "4")), 28))
                End Sub)
     End Sub
 

@@ -58,6 +58,37 @@ Public Class ViewTests
     End Sub
 
     <Fact>
+    Public Sub ViewModesRepaintRightAfterTheCommand()
+        Ui.Run(Sub()
+                   Dim main = StartMain()
+                   Dim view = OpenPage(main)
+                   Dim painted As RectangleF
+                   AddHandler view.Tiff.Paint, Sub(s, e) painted = view.Tiff.ImageRectangle()
+                   main.MenuVFittoWindow.PerformClick()
+                   Ui.Pump()
+                   Assert.Equal(400, painted.Width)
+                   PressTool(main, main.ShowCenterButton)
+                   Ui.Pump()
+                   Assert.Equal(50, painted.Y)
+                   main.MenuVNormal.PerformClick()
+                   Ui.Pump()
+                   Assert.Equal(New RectangleF(0, 0, 200, 100), painted)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AKeyInTheViewGoesToTheViewAndTheProgramGoesOn()
+        Ui.Run(Sub()
+                   Dim main = StartMain()
+                   Dim view = OpenPage(main)
+                   ' A typed "a", as the message loop offers it to the focused display before dispatching it.
+                   Assert.False(view.Tiff.PreProcessMessage(Message.Create(view.Tiff.Handle, &H100, New IntPtr(Keys.A), IntPtr.Zero)))
+                   Assert.False(view.Tiff.PreProcessMessage(Message.Create(view.Tiff.Handle, &H102, New IntPtr(AscW("a"c)), IntPtr.Zero)))
+                   Assert.True(main.Visible)
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub ZoomMagnifyRulersToolbarAndInvert()
         Ui.Run(Sub()
                    Dim main = StartMain()

@@ -688,6 +688,7 @@ namespace TiffFormBase
 		
 			// The dialog state is rebuilt from the row's text, not reread from the file.
 			tagID = Convert.ToInt32(Item.Text);
+			tagName = "???TAG???";
 			for (int i=0;i<TagNumbers.Length;i++)
 			{
 				if (tagID == TagNumbers[i])
@@ -791,6 +792,7 @@ namespace TiffFormBase
 			ListViewItem Item = listView1.SelectedItems[0];
 		
 			tagID = Convert.ToInt32(Item.Text);
+			tagName = "???TAG???";
 			for (int i=0;i<TagNumbers.Length;i++)
 			{
 				if (tagID == TagNumbers[i])

@@ -127,6 +127,7 @@ public class TiffFormTests
 		Ui.Run(() =>
 		{
 			var form = Open(MakeTiff(true, 1));
+			Add(form, "65001", "SHORT", "5");
 			string shown = null;
 			Action<Form> read = dialog => { shown = Ui.Get<TextBox>(dialog, "textBox1").Text; Ui.Click(dialog, "OKButton"); };
 			Select(form, 282);
@@ -141,6 +142,11 @@ public class TiffFormTests
 			Ui.Answer(read);
 			Ui.Click(form, "FullInfoButton");
 			Assert.Contains("2", shown);
+			// A tag the name table lacks is named as the list names it.
+			Select(form, 65001);
+			Ui.Answer(read);
+			Ui.Click(form, "FullInfoButton");
+			Assert.StartsWith("TAGID: 65001 = ???TAG???", shown);
 		});
 	}
 

@@ -164,6 +164,44 @@ public class FormMainTests
 	}
 
 	[Fact]
+	public void ScanAtUnequalResolutionsCoversTheAreaOfThePicture()
+	{
+		// The scanner's picture: a page of 8.5 x 11 inches at 100 pixels an inch, black left of 2 inches.
+		string picture = Temp(".bmp");
+		using (var image = new System.Drawing.Bitmap(850, 1100))
+		{
+			using (var g = System.Drawing.Graphics.FromImage(image))
+			{
+				g.Clear(System.Drawing.Color.White);
+				g.FillRectangle(System.Drawing.Brushes.Black, 0, 0, 200, 1100);
+			}
+			image.Save(picture, System.Drawing.Imaging.ImageFormat.Bmp);
+		}
+		Environment.SetEnvironmentVariable("VIRTUAL_SCANNER_IMAGE", picture);
+		try
+		{
+			Ui.Run(() =>
+			{
+				var form = Start();
+				Choose(form, "ICAP_XRESOLUTION");
+				Set(form, "200");
+				ScanWith(form, "RBDISPLAY", Area("4", "1"));
+				using (var page = (System.Drawing.Bitmap)Application.OpenForms.OfType<FormShowImage>().Single().BiDisp.Picture)
+				{
+					Assert.Equal(800, page.Width);
+					Assert.Equal(100, page.Height);
+					Assert.True(page.GetPixel(395, 50).R < 128);
+					Assert.True(page.GetPixel(405, 50).R >= 128);
+				}
+			});
+		}
+		finally
+		{
+			Environment.SetEnvironmentVariable("VIRTUAL_SCANNER_IMAGE", null);
+		}
+	}
+
+	[Fact]
 	public void ScanToFileWritesTheCurrentFormat()
 	{
 		Ui.Run(() =>
@@ -179,6 +217,22 @@ public class FormMainTests
 				Assert.Equal(System.Drawing.Imaging.PixelFormat.Format1bppIndexed, image.PixelFormat);
 			}
 			Assert.Equal("Scanning to file finished successfully", Items(form, "LBLIST").Last());
+
+			// The name offered, beside the program.
+			Choose(form, "ICAP_IMAGEFILEFORMAT");
+			Set(form, "7");
+			file = Path.Combine(Application.StartupPath, "TEST.png");
+			File.Delete(file);
+			try
+			{
+				ScanWith(form, "RBFILE", Area("1", "1"));
+				using (var image = new System.Drawing.Bitmap(file))
+					Assert.Equal(System.Drawing.Imaging.ImageFormat.Png, image.RawFormat);
+			}
+			finally
+			{
+				File.Delete(file);
+			}
 		});
 	}
 
