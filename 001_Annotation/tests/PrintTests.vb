@@ -9,8 +9,9 @@ Public Class PrintTests
         Return CInt(main.GetType().GetField("pDev", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(main))
     End Function
 
-    Private Shared Function Printed() As String()
-        Return If(Directory.Exists(Folder), Directory.GetFiles(Folder, "*.pdf"), New String() {})
+    ''' <summary>The PDF files written since the given time (CUPS may reuse a job's file name).</summary>
+    Private Shared Function Printed(ByVal since As DateTime) As String()
+        Return If(Directory.Exists(Folder), Directory.GetFiles(Folder, "*.pdf").Where(Function(job) File.GetLastWriteTime(job) >= since).ToArray(), New String() {})
     End Function
 
     <Fact>
@@ -44,16 +45,16 @@ Public Class PrintTests
         Ui.Run(Sub()
                    Dim main = StartMain()
                    OpenFile(main, MakeImage(200, 100, Sub(g) g.FillRectangle(Brushes.Black, 0, 0, 100, 100)), 4)
-                   Dim before = Printed()
+                   Dim before = DateTime.Now
                    main.MenuPrint.PerformClick()
                    Ui.Answer(Sub(dialog) CType(dialog, frmPrinterChoose).button1.PerformClick())
                    main.MenuItem12.PerformClick()
                    PressTool(main, main.printButton)
                    Dim until = DateTime.Now.AddSeconds(60)
-                   While Printed().Except(before).Count() < 2 AndAlso DateTime.Now < until
+                   While Printed(before).Length < 2 AndAlso DateTime.Now < until
                        Threading.Thread.Sleep(200)
                    End While
-                   Dim jobs = Printed().Except(before).ToArray()
+                   Dim jobs = Printed(before)
                    Assert.Equal(2, jobs.Length)
                    Threading.Thread.Sleep(1000)
                    For Each job In jobs
