@@ -60,9 +60,9 @@ Public Class AnnoView
         ' every unqualified Tiff in this method is the COM object created below.
         hDib = Me.Tiff.hDib
         If (hDib <> 0) Then
-            myDoc.isDirty = False
             ' Type codes here: 1 and 9 insert the page into a TIFF, 2 bitmap, 3 CALS, 4 CCITT, 5
-            ' MMR, 7 Bicom TIFF, 8 Dialogic TIFF. Any other value writes nothing.
+            ' MMR, 7 Bicom TIFF, 8 Dialogic TIFF. Any other value writes nothing, and only a
+            ' successful write marks the document clean.
             Select Case m_ImageType
                 Case 1, 9
                     Tiff = CreateObject("BITIFF.BITiffCtrl.1")
@@ -70,17 +70,17 @@ Public Class AnnoView
                     ' 1).
                     bAns = Tiff.InsertTiffImage(myDoc.szFileName, hDib, 201, False, 1, m_nCurrentImage, False, True)
                     Tiff = Nothing
-                    Exit Sub
+                    Exit Select
                 Case 2
                     Command = CreateObject("BIDIB.BIDIBCtrl.1")
                     bAns = Command.SaveDIB(myDoc.szFileName, hDib)
                     Command = Nothing
-                    Exit Sub
+                    Exit Select
                 Case 3
                     Tiff = CreateObject("BITIFF.BITiffCtrl.1")
                     bAns = Tiff.SaveCALS(myDoc.szFileName, hDib, 90, 270, False)
                     Tiff = Nothing
-                    Exit Sub
+                    Exit Select
                 Case 4
                     Dim dlg As New FormCCITT
                     ' Cancelling the dialog writes nothing.
@@ -88,7 +88,7 @@ Public Class AnnoView
                         Tiff = CreateObject("BITIFF.BITiffCtrl.1")
                         bAns = Tiff.EncodeCcittImage(myDoc.szFileName, hDib, dlg.nCompType)
                         Tiff = Nothing
-                        Exit Sub
+                        Exit Select
                     End If
                 Case 5
                     Dim dlg As New FormIBMMMR
@@ -96,7 +96,7 @@ Public Class AnnoView
                         Tiff = CreateObject("BITIFF.BITiffCtrl.1")
                         bAns = Tiff.EncodeMMRImage(myDoc.szFileName, hDib, dlg.nCompType)
                         Tiff = Nothing
-                        Exit Sub
+                        Exit Select
                     End If
                 Case 7
                     Tiff = CreateObject("BITIFF.BITiffCtrl.1")
@@ -108,6 +108,7 @@ Public Class AnnoView
                     bAns = Tiff.SaveDIBInDialogicTiffFile(myDoc.szFileName, hDib, 206)
                     Tiff = Nothing
             End Select
+            If bAns Then myDoc.isDirty = False
         End If
     End Sub
 
@@ -306,12 +307,19 @@ Public Class AnnoView
             'Update the Doc TYPE with the choice of the user
             If bAns Then
                 GetDocument.isDirty = False
+                ' The view now stands for the file written, which holds this one page.
+                GetDocument.szFileName = fileName
+                Me.Tiff.FileName = fileName
+                m_nNumOfPages = 1
+                m_nCurrentImage = 0
+                SetTitle()
                 If (filter = 20) Then
                     m_ImageType = 22
                 Else
                     ' Save dispatches on m_ImageType, so after a successful Save As the filter
-                    ' number decides how the next Save writes the file. Filter 20 is stored as 22.
-                    m_ImageType = filter
+                    ' is stored as the image type of its format, which the next Save writes.
+                    ' Filter 20 is stored as 22.
+                    m_ImageType = Choose(filter, 1, 2, 2, 3, 4, 5, 9, 7, 8)
                 End If
 
             End If

@@ -415,7 +415,7 @@ Public Class Form1
             MenuIRotate.Enabled = False
             Rotate90Button.Enabled = False
             Rotate270Button.Enabled = False
-            FlipVertButton.Enabled = False
+            FlipHorButton.Enabled = False
             FlipVertButton.Enabled = False
             MenuIFlip.Enabled = False
             MenuIInvert.Enabled = False
@@ -439,7 +439,7 @@ Public Class Form1
                 MenuIRotate.Enabled = True
                 Rotate90Button.Enabled = True
                 Rotate270Button.Enabled = True
-                FlipVertButton.Enabled = True
+                FlipHorButton.Enabled = True
                 FlipVertButton.Enabled = True
                 MenuIFlip.Enabled = True
                 MenuIInvert.Enabled = True
@@ -1152,6 +1152,7 @@ Public Class Form1
         End If
         If hDib > 0 Then
             currView.Tiff.hDib = hDib
+            currView.GetDocument.isDirty = True
             UpdateMenu()
         End If
     End Sub

@@ -107,14 +107,14 @@ Public Class FormCombineDIB
 FormCombineDIB_Err:
 
         ' Error 13 is a type mismatch, raised when CInt cannot convert the text in either offset
-        ' box.
-        If (Err.Number = 13) Then
+        ' box, and error 6 an overflow, raised when the number is too large for an Integer.
+        If (Err.Number = 13) Or (Err.Number = 6) Then
             ' Invalid integer.
             MsgBox("The offset values must me integer.", MsgBoxStyle.Exclamation)
             TextBoxX.Focus()
             Exit Sub
         End If
-        ' Any error other than 13 continues at the statement after the one that failed.
+        ' Any other error continues at the statement after the one that failed.
         Resume Next
     End Sub
 
@@ -125,17 +125,14 @@ FormCombineDIB_Err:
 
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        OpenFileDialog1.ShowDialog()
-        TextBoxSrc.Text = OpenFileDialog1.FileName
+        If OpenFileDialog1.ShowDialog() = DialogResult.OK Then TextBoxSrc.Text = OpenFileDialog1.FileName
     End Sub
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
-        OpenFileDialog1.ShowDialog()
-        TextBoxDest.Text = OpenFileDialog1.FileName
+        If OpenFileDialog1.ShowDialog() = DialogResult.OK Then TextBoxDest.Text = OpenFileDialog1.FileName
     End Sub
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
-        OpenFileDialog1.ShowDialog()
-        TextBoxMask.Text = OpenFileDialog1.FileName
+        If OpenFileDialog1.ShowDialog() = DialogResult.OK Then TextBoxMask.Text = OpenFileDialog1.FileName
     End Sub
 End Class

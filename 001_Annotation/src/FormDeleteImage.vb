@@ -56,7 +56,7 @@ Public Class FormDeleteImage
         Else
 errmsg:
             MsgBox("Error: " + Str(Err.Number))
-            Resume Next
+            Exit Sub
         End If
     End Sub
 End Class

@@ -76,6 +76,8 @@ Public Class FormInsertImage
         Exit Sub
 EH:
         Me.Cursor = Cursors.Default
+        Me.BtnOK.Enabled = True
+        Me.BtnCancel.Enabled = True
         MsgBox("Error: " & Str(Err.Number), MsgBoxStyle.Exclamation)
     End Sub
 

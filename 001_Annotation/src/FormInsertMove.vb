@@ -117,11 +117,14 @@ Public Class FormInsertMove
             ret = PBITiff.InsertTiffImage(view.GetDocument.szFileName, _
                   DibHandle, TCOMP_NOCOMP, False, 1, numto, FAST, False)
 
-            If Not ret Then MsgBox("Error in 'Insert/Move' (insert) method")
+            ' A failed insert leaves the source page where it is.
+            If Not ret Then
+                MsgBox("Error in 'Insert/Move' (insert) method")
+            Else
+                ret = PBITiff.DeleteTiffImage(view.GetDocument.szFileName, numfrom - 1, FAST)
 
-            ret = PBITiff.DeleteTiffImage(view.GetDocument.szFileName, numfrom - 1, FAST)
-
-            If Not ret Then MsgBox("Error in 'Insert/Move' (delete) method")
+                If Not ret Then MsgBox("Error in 'Insert/Move' (delete) method") Else view.ReloadDocument()
+            End If
 
         Else
             ' Moving backward, the copy goes in before the source, shifting it one place, so it is
@@ -130,14 +133,16 @@ Public Class FormInsertMove
             ret = PBITiff.InsertTiffImage(view.GetDocument.szFileName, _
                   DibHandle, TCOMP_NOCOMP, False, 1, numto - 1, FAST, False)
 
-            If Not ret Then MsgBox("Error in 'Insert/Move' (insert2) method")
-
-            ret = PBITiff.DeleteTiffImage(view.GetDocument.szFileName, numfrom, FAST)
             If Not ret Then
-                MsgBox("Error in 'Insert/Move' (delete2) method")
+                MsgBox("Error in 'Insert/Move' (insert2) method")
             Else
-                view.ReloadDocument()
-                MsgBox("csekkold meg kiccsavo")
+                ret = PBITiff.DeleteTiffImage(view.GetDocument.szFileName, numfrom, FAST)
+                If Not ret Then
+                    MsgBox("Error in 'Insert/Move' (delete2) method")
+                Else
+                    view.ReloadDocument()
+                    MsgBox("csekkold meg kiccsavo")
+                End If
             End If
         End If
         Me.Close()
@@ -145,7 +150,7 @@ Public Class FormInsertMove
 
 ErrorBtnOK:
         MsgBox("Error: " & Str(Err.Number()))
-        Resume Next
+        Exit Sub
 
     End Sub
 

@@ -102,6 +102,8 @@ Public Class FormSplit
         OpenFileDialog1.CheckFileExists = False
 
         If OpenFileDialog1.ShowDialog() <> DialogResult.OK Then
+            ' A cancelled browse keeps both files, and OK is back as the source browse sets it.
+            ButtonOK.Enabled = (m_szNewFileName <> String.Empty And m_iNumOfPages > 1)
             Exit Sub
         End If
 
@@ -117,7 +119,8 @@ Public Class FormSplit
 
     Private Sub ButtonCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonCancel.Click
 
-        m_szNewFileName = CType(m_szSrcFileName = String.Empty, String)
+        m_szNewFileName = String.Empty
+        m_szSrcFileName = String.Empty
         m_iSplitPage = -1
 
         Me.Close()
@@ -128,7 +131,8 @@ Public Class FormSplit
         Dim FindPos As Long
 
         m_szNewFileName = TextBoxNew.Text
-        m_iSplitPage = CType(ComboBoxSplitPage.Text, Integer)
+        ' Text that is no whole number gives 0, which the page check below refuses.
+        Integer.TryParse(ComboBoxSplitPage.Text, m_iSplitPage)
 
         ErrorProvider1.Clear()
 
@@ -139,7 +143,8 @@ Public Class FormSplit
         End If
 
         FindPos = m_szNewFileName.LastIndexOf(".")
-        If FindPos <= 0 Then
+        ' A dot in a folder name is no extension.
+        If FindPos <= 0 Or FindPos < m_szNewFileName.LastIndexOfAny("\/".ToCharArray()) Then
             'No type found!
             m_szNewFileName = m_szNewFileName & ".tif"
         Else

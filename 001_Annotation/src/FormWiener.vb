@@ -118,7 +118,9 @@ ErrHandler:
         If (Err.Number() = 13) Then    ' Type mismatch
             MsgBox("Please enter integer between 0 and 10000 to the Spectral Multiplier edit box." + ControlChars.CrLf + "Please enter double to the Noise/Signal Ratio edit box.", MsgBoxStyle.Exclamation)
             Me.Cursor = System.Windows.Forms.Cursors.Default
-        Else
+        ElseIf (Err.Number() <> 0) Then
+            MsgBox("Error: " & Str(Err.Number()), MsgBoxStyle.Exclamation)
+            Me.Cursor = System.Windows.Forms.Cursors.Default
         End If
 
     End Sub

@@ -94,7 +94,7 @@ Public Class FormFTTInverse
         Me.Close()
 
 ' A successful run also reaches this label, with Err.Number 0, and falls into Case Else. Error 13
-' comes from CInt on empty or non-numeric text.
+' comes from CInt on empty or non-numeric text; any other error is shown.
 L0:
 
         Select Case Err.Number
@@ -102,6 +102,9 @@ L0:
                 MsgBox("Please enter integer between 0 and 10000.", MsgBoxStyle.Exclamation)
                 Me.Cursor = Cursors.Default
                 EDTSpec.Focus()
+            Case Is <> 0
+                MsgBox("Error: " & Str(Err.Number), MsgBoxStyle.Exclamation)
+                Me.Cursor = Cursors.Default
             Case Else
 
         End Select

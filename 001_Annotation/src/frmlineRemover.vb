@@ -34,7 +34,8 @@ Exit_Button1_Click:
 
 Err_Button1_Click:
 
-        If Err.Number = 13 Then
+        ' 6: a whole number too large for Percent.
+        If Err.Number = 13 Or Err.Number = 6 Then
             MsgBox("Please integer between 0 and 100 into Edit Box.", MsgBoxStyle.Exclamation + MsgBoxStyle.OKOnly)
             TXTPercent.Focus()
         End If

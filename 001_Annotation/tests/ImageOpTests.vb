@@ -48,6 +48,7 @@ Public Class ImageOpTests
                    view = OpenFile(main, MakeTiffOfDepth(32))
                    main.MenuIC32to24.PerformClick()
                    Assert.Equal(24, view.Tiff.ColorDepth)
+                   Assert.True(view.GetDocument.isDirty)
                End Sub)
     End Sub
 
@@ -153,10 +154,13 @@ Public Class ImageOpTests
                                  form.TextBoxY.Text = "0"
                                  Ui.Press("OK")
                                  form.ButtonOK.PerformClick()
+                                 form.TextBoxX.Text = "99999999999"
+                                 Ui.Press("OK")
+                                 form.ButtonOK.PerformClick()
                                  form.ButtonCancel.PerformClick()
                              End Sub)
                    main.MenuItem15.PerformClick()
-                   Assert.Equal({"The Source file editbox is empty.", "The X offset must be between 0 and  9."}, Ui.Messages.ToArray())
+                   Assert.Equal({"The Source file editbox is empty.", "The X offset must be between 0 and  9.", "The offset values must me integer."}, Ui.Messages.ToArray())
                    Assert.Empty(main.MdiChildren)
                End Sub)
     End Sub

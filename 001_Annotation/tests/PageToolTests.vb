@@ -57,11 +57,26 @@ Public Class PageToolTests
                                  Ui.Press("OK")
                                  move.TextBoxImgTo.Text = "1"
                                  move.BtnOK.PerformClick()
+                                 ' A number too large for a page stops at its error.
+                                 Ui.Press("OK")
+                                 move.TextBoxImgFrom.Text = "1e30"
+                                 move.BtnOK.PerformClick()
                                  move.BtnCancel.PerformClick()
                              End Sub)
                    main.MenuTInsMoveImg.PerformClick()
+                   Ui.Answer(Sub(dialog)
+                                 Dim split = CType(dialog, FormSplit)
+                                 split.ComboBoxSplitPage.Text = "x"
+                                 Ui.ChooseFile(TempName(".tif"))
+                                 split.ButtonNew.PerformClick()
+                                 Ui.Press("OK")
+                                 split.ButtonOK.PerformClick()
+                                 split.ButtonCancel.PerformClick()
+                             End Sub)
+                   main.MenuTSplitTiff.PerformClick()
                    Dim wrongPage = "Image number must be an integer number between 1 and 3 !"
-                   Assert.Equal({wrongPage, wrongPage, wrongPage, "Image number must be an integer number between 1 and  3 !", "Image 'from position' and 'to position' must be different!"}, Ui.Messages.ToArray())
+                   Assert.Equal({wrongPage, wrongPage, wrongPage, "Image number must be an integer number between 1 and  3 !", "Image 'from position' and 'to position' must be different!",
+                                 "Error:  6", "Invalid page number entered." & vbCrLf & "The Image number must be between 1 and 2."}, Ui.Messages.ToArray())
                    Assert.Equal({40, 80, 120}, PageLevels(name))
                End Sub)
     End Sub
@@ -88,7 +103,7 @@ Public Class PageToolTests
         Ui.Run(Sub()
                    Dim main = StartMain()
                    Dim name = MakeTiff(4)
-                   OpenFile(main, name)
+                   Dim view = OpenFile(main, name)
                    Dim proposed As String = Nothing
                    Ui.Answer(Sub(dialog)
                                  Dim move = CType(dialog, FormInsertMove)
@@ -99,6 +114,9 @@ Public Class PageToolTests
                    main.MenuTInsMoveImg.PerformClick()
                    Assert.Equal(" 1", proposed)
                    Assert.Equal({80, 120, 40, 160}, PageLevels(name))
+                   Using image = Shown(view)
+                       Assert.Equal(80, CInt(image.GetPixel(0, 0).R))
+                   End Using
                    Ui.Answer(Sub(dialog)
                                  Dim move = CType(dialog, FormInsertMove)
                                  move.TextBoxImgFrom.Text = "4"
@@ -108,6 +126,30 @@ Public Class PageToolTests
                              End Sub)
                    main.MenuTInsMoveImg.PerformClick()
                    Assert.Equal({160, 80, 120, 40}, PageLevels(name))
+                   ' A page that cannot be read is not inserted, and so stays where it was.
+                   Using tiff = BitMiracle.LibTiff.Classic.Tiff.Open(name, "a")
+                       tiff.SetField(BitMiracle.LibTiff.Classic.TiffTag.IMAGEWIDTH, 8)
+                       tiff.SetField(BitMiracle.LibTiff.Classic.TiffTag.IMAGELENGTH, 8)
+                       tiff.SetField(BitMiracle.LibTiff.Classic.TiffTag.BITSPERSAMPLE, 8)
+                       tiff.SetField(BitMiracle.LibTiff.Classic.TiffTag.SAMPLESPERPIXEL, 3)
+                       tiff.SetField(BitMiracle.LibTiff.Classic.TiffTag.PHOTOMETRIC, BitMiracle.LibTiff.Classic.Photometric.RGB)
+                       tiff.SetField(BitMiracle.LibTiff.Classic.TiffTag.PLANARCONFIG, BitMiracle.LibTiff.Classic.PlanarConfig.CONTIG)
+                       tiff.SetField(BitMiracle.LibTiff.Classic.TiffTag.COMPRESSION, 60000)
+                       tiff.WriteRawStrip(0, New Byte(191) {}, 192)
+                   End Using
+                   OpenFile(main, name)
+                   Ui.Answer(Sub(dialog)
+                                 Dim move = CType(dialog, FormInsertMove)
+                                 move.TextBoxImgFrom.Text = "5"
+                                 move.TextBoxImgTo.Text = "1"
+                                 Ui.Press("OK")
+                                 move.BtnOK.PerformClick()
+                             End Sub)
+                   main.MenuTInsMoveImg.PerformClick()
+                   Assert.Equal("Error in 'Insert/Move' (insert2) method", Ui.Messages.Last())
+                   Using tiff = BitMiracle.LibTiff.Classic.Tiff.Open(name, "r")
+                       Assert.Equal(5, tiff.NumberOfDirectories())
+                   End Using
                End Sub)
     End Sub
 
