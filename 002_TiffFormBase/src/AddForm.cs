@@ -248,7 +248,7 @@ namespace TiffFormBase
 			if (!TagIDTextBox.Text.Equals(""))
 			{
 				char last = TagIDTextBox.Text[TagIDTextBox.Text.Length - 1];
-				if (last < '0' || last > '9')
+				if (last < '0' || last > '9' || !long.TryParse(TagIDTextBox.Text, out _))
 				{
 					MessageBox.Show("Invalid input data", "Error");
 					TagIDTextBox.Text = "";
@@ -276,15 +276,16 @@ namespace TiffFormBase
 				{
 					return;
 				}
+				// A blank line is skipped: it holds no value and is not counted.
 				if (TagValuesTextBox.Lines[i].Equals(""))
 				{
-					return;
+					continue;
 				}
-				// ASCII accepts any text, while the other types must end each line in a digit.
+				// ASCII accepts any text, while the other types must hold a whole number on each line.
 				if (!TagTypeCombo.Text.Equals("ASCII"))
 				{
 					char tmp = TagValuesTextBox.Lines[i][TagValuesTextBox.Lines[i].Length - 1];
-					if (tmp < '0' || tmp > '9')
+					if (tmp < '0' || tmp > '9' || !long.TryParse(TagValuesTextBox.Lines[i], out _))
 					{
 						MessageBox.Show("Invalid input data", "Error");
 						TagValuesTextBox.Text = "";
@@ -341,8 +342,6 @@ namespace TiffFormBase
 						count++;
 					}
 				}
-				// Reached only when the loop above met no blank line. A blank line returns early
-				// and leaves the count unchanged.
 				TagCountTextBox.Text = count.ToString();
 			}
 		}
@@ -385,10 +384,10 @@ namespace TiffFormBase
 				}
 				if (RationalSecondTextBox.Lines[i].Equals(""))
 				{
-					return;
+					continue;
 				}
 				char tmp = RationalSecondTextBox.Lines[i][RationalSecondTextBox.Lines[i].Length - 1];
-				if (tmp < '0' || tmp > '9')
+				if (tmp < '0' || tmp > '9' || !long.TryParse(RationalSecondTextBox.Lines[i], out _))
 				{
 					MessageBox.Show("Invalid input data", "Error");
 					RationalSecondTextBox.Text = "";
@@ -429,6 +428,8 @@ namespace TiffFormBase
 						break;
 				}
 				long[] tagValuesLong;
+				// The count is of the lines that hold a value, so blank lines are passed over.
+				string[] lines = Array.FindAll(TagValuesTextBox.Lines, line => line != "");
 				if (tmpType == (int)TiffForm.TiffFieldType.TIFF_RATIONAL)
 				{
 					// RATIONAL entries take two slots each, numerator then denominator, so a count
@@ -443,7 +444,7 @@ namespace TiffFormBase
 				{
 					for (int i = 0; i < Convert.ToInt64(TagCountTextBox.Text); i++)
 					{
-						tagValuesLong[i] = Convert.ToInt64(TagValuesTextBox.Lines[i]);
+						tagValuesLong[i] = Convert.ToInt64(lines[i]);
 					}
 				}
 				else
@@ -453,7 +454,7 @@ namespace TiffFormBase
 						int j = 0;
 						for (int i = 0; i < Convert.ToInt64(TagCountTextBox.Text); i++)
 						{
-							tagValuesLong[j] = Convert.ToInt64(TagValuesTextBox.Lines[i]);
+							tagValuesLong[j] = Convert.ToInt64(lines[i]);
 							// A missing or blank line in the second-value box stores 0 as the
 							// denominator for that entry.
 							if (i < RationalSecondTextBox.Lines.Length)

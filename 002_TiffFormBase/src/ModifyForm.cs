@@ -46,7 +46,7 @@ namespace TiffFormBase
 			TagTypeCombo.Items.Add("SHORT");
 			TagTypeCombo.Items.Add("LONG");
 			TagTypeCombo.Items.Add("RATIONAL");
-			// The type is set before the values because changing the combo text runs
+			// The type is set before the values because changing the combo's item runs
 			// TagTypeCombo_TextChanged, which empties both value boxes.
 			TagTypeCombo.Text = TiffForm.tagTypeS;
 			TagValuesTextBox.Text = "";
@@ -234,7 +234,7 @@ namespace TiffFormBase
 			this.TagTypeCombo.Name = "TagTypeCombo";
 			this.TagTypeCombo.Size = new System.Drawing.Size(128, 21);
 			this.TagTypeCombo.TabIndex = 13;
-			this.TagTypeCombo.TextChanged += new System.EventHandler(this.TagTypeCombo_TextChanged);
+			this.TagTypeCombo.SelectedIndexChanged += new System.EventHandler(this.TagTypeCombo_TextChanged);
 			// 
 			// ModifyForm
 			// 
@@ -271,9 +271,9 @@ namespace TiffFormBase
 		}
 
 		/// <summary>
-		/// Checks the value lines on every edit. An empty box or empty line ends the check. For
-		/// numeric types each line must end in a digit and stay within the type's limit, or the
-		/// whole box is cleared, which raises this handler again with empty text.
+		/// Checks the value lines on every edit. An empty box ends the check and an empty line is
+		/// passed over. For numeric types each line must hold a whole number within the type's
+		/// limit, or the whole box is cleared, which raises this handler again with empty text.
 		/// </summary>
 		private void TagValuesTextBox_TextChanged(object sender, System.EventArgs e)
 		{
@@ -282,10 +282,10 @@ namespace TiffFormBase
 				if(TagValuesTextBox.Text.Equals(""))
 					return;
 				if(TagValuesTextBox.Lines[i].Equals(""))
-					return;
+					continue;
 				if(!TagTypeCombo.Text.Equals("ASCII")){
 					Char aChar = TagValuesTextBox.Lines[i][TagValuesTextBox.Lines[i].Length-1];
-					if(aChar < '0' || aChar > '9')
+					if(aChar < '0' || aChar > '9' || !long.TryParse(TagValuesTextBox.Lines[i], out _))
 					{
 						MessageBox.Show("Invalid input data", "Error");
 						TagValuesTextBox.Text = "";
@@ -366,6 +366,8 @@ namespace TiffFormBase
 						break;
 				}
 				long[] tagValues;
+				// The count is of the lines that hold a value, so blank lines are passed over.
+				string[] lines = Array.FindAll(TagValuesTextBox.Lines, line => line != "");
 				if(addW == 5)
 					tagValues = new long[2*Convert.ToInt64(TagCountTextBox.Text)];
 				else
@@ -381,7 +383,7 @@ namespace TiffFormBase
 							// 5, 0.
 							int count = 0;
 							for(int i=0;i<Convert.ToInt64(TagCountTextBox.Text);i++){
-								tagValues[count] = Convert.ToInt64(TagValuesTextBox.Lines[i]);
+								tagValues[count] = Convert.ToInt64(lines[i]);
 								if(i < RationalSecondTextBox.Lines.Length){
                                     if (RationalSecondTextBox.Lines[i].Equals(""))
 										tagValues[count+1] = 0;
@@ -395,7 +397,7 @@ namespace TiffFormBase
 						break;
 					default: 
 						for(int i=0;i<Convert.ToInt64(TagCountTextBox.Text);i++){
-							tagValues[i] = Convert.ToInt64(TagValuesTextBox.Lines[i]);
+							tagValues[i] = Convert.ToInt64(lines[i]);
 						}
 						break;
 				}
@@ -431,9 +433,9 @@ namespace TiffFormBase
 				if(RationalSecondTextBox.Text.Equals(""))
 					return;
 				if(RationalSecondTextBox.Lines[i].Equals(""))
-					return;
+					continue;
 				Char aChar = RationalSecondTextBox.Lines[i][RationalSecondTextBox.Lines[i].Length-1];
-				if(aChar < '0' || aChar > '9')
+				if(aChar < '0' || aChar > '9' || !long.TryParse(RationalSecondTextBox.Lines[i], out _))
 				{
 					MessageBox.Show("Invalid input data", "Error");
 					RationalSecondTextBox.Text = "";
@@ -453,6 +455,7 @@ namespace TiffFormBase
 			// type.
 			TagValuesTextBox.Text = "";
 			RationalSecondTextBox.Text = "";
+			RationalSecondTextBox.Enabled = TagTypeCombo.Text.Equals("RATIONAL");
 		}
 	}
 }

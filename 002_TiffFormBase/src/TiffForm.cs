@@ -540,7 +540,9 @@ namespace TiffFormBase
 					// before "338".
 					listView1.Items.Add(listitem);
 				}
-				listView1.Items[0].Selected=true;
+				// A directory may hold no tags, and then there is no row to select.
+				if (listView1.Items.Count > 0)
+					listView1.Items[0].Selected=true;
 
 			}
 
@@ -663,8 +665,8 @@ namespace TiffFormBase
 							tagValue = (BITiff1.GetNumericTag(fileName, (short)(imageNumber-1), tagID)).ToString();
 						}
 					break;
-				// Other type codes show an empty value. The handlers' text switch has no case for
-				// "UNKNOWN TYPE", so tagType keeps whatever it held before.
+				// Other type codes show an empty value. The handlers' text switch gives
+				// "UNKNOWN TYPE" the code 0.
 				default:
 					tagTypeS="UNKNOWN TYPE";
 					tagValue = "";
@@ -679,7 +681,10 @@ namespace TiffFormBase
 
 		private void FullInfoButton_Click(object sender, System.EventArgs e)
 		{
-			// With nothing selected, the first row is selected so that SelectedItems[0] exists.
+			// With nothing selected, the first row is selected so that SelectedItems[0] exists; a
+			// page without tags has no row.
+			if (listView1.Items.Count==0)
+				return;
 			if (listView1.SelectedItems.Count==0)
 			{
 				listView1.Items[0].Selected=true;
@@ -716,6 +721,9 @@ namespace TiffFormBase
 				case "RATIONAL":
 					tagType = 5;
 					break;
+				default:
+					tagType = 0;
+					break;
 			}
 			tagDataCount =  Convert.ToInt32(Item.SubItems[3].Text);
 			tagValue = Item.SubItems[4].Text;		
@@ -723,6 +731,7 @@ namespace TiffFormBase
 			{
 				FullInfoForm ininform = new FullInfoForm();
 				ininform.ShowDialog();
+				ininform.Dispose();
 				break;
 			}
 		}
@@ -746,6 +755,7 @@ namespace TiffFormBase
 			{
 				AddForm addform = new AddForm();
 				addform.ShowDialog();
+				addform.Dispose();
 				break;
 			}
 			ShowTags();
@@ -785,6 +795,8 @@ namespace TiffFormBase
 
 		private void ModifyButton_Click(object sender, System.EventArgs e)
 		{
+			if (listView1.Items.Count==0)
+				return;
 			if (listView1.SelectedItems.Count==0)
 			{
 				listView1.Items[0].Selected=true;
@@ -819,6 +831,9 @@ namespace TiffFormBase
 				case "RATIONAL":
 					tagType = 5;
 					break;
+				default:
+					tagType = 0;
+					break;
 			}
 			tagDataCount =  Convert.ToInt32(Item.SubItems[3].Text);
 			tagValue = Item.SubItems[4].Text;		
@@ -827,6 +842,7 @@ namespace TiffFormBase
 			{
 				ModifyForm modform = new ModifyForm();
 				modform.ShowDialog();
+				modform.Dispose();
 				break;
 			}
 			// Reload so the list reflects the file as it stands after the dialog closes.

@@ -104,6 +104,14 @@ public class TiffFormTests
 			form = Open(MakeTiff(false, 1));
 			Assert.Equal("Byte order: INTEL (low-high)", Ui.Get<Label>(form, "ByteOrderLabel").Text);
 			Assert.Equal("10", Cells(form, 256)[4]);
+
+			// A directory of no tags lists no row, and Full Info and Modify have none to show.
+			string empty = Path.Combine(Path.GetDirectoryName(MakeTiff(false, 1)), "empty.tif");
+			File.WriteAllBytes(empty, new byte[] { 0x49, 0x49, 42, 0, 8, 0, 0, 0, 0, 0, 0, 0, 0, 0 });
+			form = Open(empty);
+			Assert.Empty(Ui.Get<ListView>(form, "listView1").Items);
+			Ui.Click(form, "FullInfoButton");
+			Ui.Click(form, "ModifyButton");
 		});
 	}
 
@@ -178,6 +186,9 @@ public class TiffFormTests
 			Add(form, "65001", "SHORT", "60000");
 			Add(form, "65002", "LONG", "4000000000");
 			Add(form, "65003", "RATIONAL", "3\r\n5", "4\r\n6");
+			// Blank lines hold no value.
+			Add(form, "65004", "SHORT", "1\r\n\r\n2\r\n");
+			Assert.Equal(new[] { "2", "1 2 " }, Cells(form, 65004).Skip(3).Take(2));
 			Assert.Equal(new[] { "BYTE", "2", "7 9 " }, Cells(form, 65000).Skip(2).Take(3));
 			Assert.Equal("an artist", Cells(form, 315)[4]);
 			Assert.Equal("60000", Cells(form, 65001)[4]);
@@ -211,10 +222,16 @@ public class TiffFormTests
 				Ui.Press("OK");
 				values.Text = "1x";
 				Assert.Equal("", values.Text);
+				Ui.Press("OK");
+				values.Text = "1x2";
+				Assert.Equal("", values.Text);
+				Ui.Press("OK");
+				Ui.Get<TextBox>(dialog, "TagIDTextBox").Text = "6a5";
+				Assert.Equal("", Ui.Get<TextBox>(dialog, "TagIDTextBox").Text);
 				Ui.Click(dialog, "Cancelbutton");
 			});
 			Ui.Click(form, "AddButton");
-			Assert.Equal(new[] { "This tag can't greater than 255", "Invalid input data" }, Ui.Messages);
+			Assert.Equal(new[] { "This tag can't greater than 255", "Invalid input data", "Invalid input data", "Invalid input data" }, Ui.Messages);
 			Assert.Null(Row(form, 65010));
 		});
 	}
@@ -251,6 +268,36 @@ public class TiffFormTests
 			Ui.Click(form, "ModifyButton");
 			Assert.Equal(new[] { "maker" }, loaded);
 			Assert.Equal("another", Cells(form, 305)[4]);
+		});
+	}
+
+	[Fact]
+	public void ModifyTagChecksItsInput()
+	{
+		Ui.Run(() =>
+		{
+			var form = Open(MakeTiff(false, 1));
+			Select(form, 297);
+			Ui.Answer(dialog =>
+			{
+				var values = Ui.Get<TextBox>(dialog, "TagValuesTextBox");
+				var seconds = Ui.Get<TextBox>(dialog, "RationalSecondTextBox");
+				Ui.Press("OK");
+				values.Text = "1x2";
+				Assert.Equal("", values.Text);
+				Ui.Get<ComboBox>(dialog, "TagTypeCombo").Text = "RATIONAL";
+				Assert.True(seconds.Enabled);
+				Ui.Press("OK");
+				seconds.Text = "1\r\n\r\nx";
+				Assert.Equal("", seconds.Text);
+				Ui.Get<ComboBox>(dialog, "TagTypeCombo").Text = "SHORT";
+				values.Text = "5\r\n\r\n7";
+				Ui.Press("OK");
+				Ui.Click(dialog, "OKButton");
+			});
+			Ui.Click(form, "ModifyButton");
+			Assert.Equal(new[] { "Invalid input data", "Invalid input data", "Are you sure you want to modify this tag?" }, Ui.Messages);
+			Assert.Equal("5 7 ", Cells(form, 297)[4]);
 		});
 	}
 

@@ -1228,6 +1228,7 @@ namespace TwainSample
 						LBVALUES.Items.Add("Step: " + Convert.ToString(BiTwain.GetStepValueFromRange(hValue)));
 						LBVALUES.Items.Add("Current Value: " + Convert.ToString(BiTwain.GetCurrentValueFromRange(hValue)));
 						LBVALUES.Items.Add("Default Value: " + Convert.ToString(BiTwain.GetDefaultValueFromRange(hValue)));
+						BiTwain.ReleaseData(hValue);
 						LBLIST.Items.Add("Getting operation of " + LBCAPS.Text + " succeded");
 						LBLIST.SelectedIndex = LBLIST.Items.Count - 1;
 					}

@@ -469,6 +469,7 @@ namespace TwainSample
 				// the FILE edit box.
 				EDTFILE.Text = dlg.FileName;
 			}
+			dlg.Dispose();
 		}
 	}
 }
