@@ -98,6 +98,18 @@ Public Class PageToolTests
                End Sub)
     End Sub
 
+    ''' <summary>Tools > Insert/Move Image of the page given to page 1, answering OK to the message that follows.</summary>
+    Private Shared Sub MoveToFirst(ByVal main As Form1, ByVal page As String)
+        Ui.Answer(Sub(dialog)
+                      Dim move = CType(dialog, FormInsertMove)
+                      move.TextBoxImgFrom.Text = page
+                      move.TextBoxImgTo.Text = "1"
+                      Ui.Press("OK")
+                      move.BtnOK.PerformClick()
+                  End Sub)
+        main.MenuTInsMoveImg.PerformClick()
+    End Sub
+
     <Fact>
     Public Sub InsertMoveMovesAPageForwardAndBackward()
         Ui.Run(Sub()
@@ -117,14 +129,7 @@ Public Class PageToolTests
                    Using image = Shown(view)
                        Assert.Equal(80, CInt(image.GetPixel(0, 0).R))
                    End Using
-                   Ui.Answer(Sub(dialog)
-                                 Dim move = CType(dialog, FormInsertMove)
-                                 move.TextBoxImgFrom.Text = "4"
-                                 move.TextBoxImgTo.Text = "1"
-                                 Ui.Press("OK")
-                                 move.BtnOK.PerformClick()
-                             End Sub)
-                   main.MenuTInsMoveImg.PerformClick()
+                   MoveToFirst(main, "4")
                    Assert.Equal({160, 80, 120, 40}, PageLevels(name))
                    ' A page that cannot be read is not inserted, and so stays where it was.
                    Using tiff = BitMiracle.LibTiff.Classic.Tiff.Open(name, "a")
@@ -138,14 +143,7 @@ Public Class PageToolTests
                        tiff.WriteRawStrip(0, New Byte(191) {}, 192)
                    End Using
                    OpenFile(main, name)
-                   Ui.Answer(Sub(dialog)
-                                 Dim move = CType(dialog, FormInsertMove)
-                                 move.TextBoxImgFrom.Text = "5"
-                                 move.TextBoxImgTo.Text = "1"
-                                 Ui.Press("OK")
-                                 move.BtnOK.PerformClick()
-                             End Sub)
-                   main.MenuTInsMoveImg.PerformClick()
+                   MoveToFirst(main, "5")
                    Assert.Equal("Error in 'Insert/Move' (insert2) method", Ui.Messages.Last())
                    Using tiff = BitMiracle.LibTiff.Classic.Tiff.Open(name, "r")
                        Assert.Equal(5, tiff.NumberOfDirectories())
