@@ -17,8 +17,8 @@ Partial Public Class Form1
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  
     'Do not modify it using the code editor.
-    Friend WithEvents MenuItem14 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem15 As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuOnlineHelp As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuCombineDIB As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem20 As System.Windows.Forms.MenuItem
     Friend WithEvents MenuECut As System.Windows.Forms.MenuItem
     Friend WithEvents MenuECopy As System.Windows.Forms.MenuItem
@@ -125,7 +125,7 @@ Partial Public Class Form1
     Friend WithEvents MenuEUndo As System.Windows.Forms.MenuItem
     Friend WithEvents MenuEUImage As System.Windows.Forms.MenuItem
     Friend WithEvents MenuEUSet As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem12 As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuPrinterSetup As System.Windows.Forms.MenuItem
     Friend WithEvents MenuTools As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem18 As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem17 As System.Windows.Forms.MenuItem
@@ -136,7 +136,7 @@ Partial Public Class Form1
     Friend WithEvents MenuIFHoriz As System.Windows.Forms.MenuItem
     Friend WithEvents MenuICFast As System.Windows.Forms.MenuItem
     Friend WithEvents MenuICSlow As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem22 As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuIClean As System.Windows.Forms.MenuItem
     Friend WithEvents MenuIC32to24 As System.Windows.Forms.MenuItem
 
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
@@ -149,13 +149,13 @@ Partial Public Class Form1
         Me.MenuSave = New System.Windows.Forms.MenuItem
         Me.MenuSaveAs = New System.Windows.Forms.MenuItem
         Me.MenuItem5 = New System.Windows.Forms.MenuItem
-        Me.MenuItem12 = New System.Windows.Forms.MenuItem
+        Me.MenuPrinterSetup = New System.Windows.Forms.MenuItem
         Me.MenuPrint = New System.Windows.Forms.MenuItem
         Me.MenuItem8 = New System.Windows.Forms.MenuItem
         Me.MenuAcquire = New System.Windows.Forms.MenuItem
         Me.MenuSelectTWAIN = New System.Windows.Forms.MenuItem
         Me.MenuItem3 = New System.Windows.Forms.MenuItem
-        Me.MenuItem15 = New System.Windows.Forms.MenuItem
+        Me.MenuCombineDIB = New System.Windows.Forms.MenuItem
         Me.MenuItem20 = New System.Windows.Forms.MenuItem
         Me.MenuExit = New System.Windows.Forms.MenuItem
         Me.MenuItemEdit = New System.Windows.Forms.MenuItem
@@ -214,7 +214,7 @@ Partial Public Class Form1
         Me.MenuTCutImg = New System.Windows.Forms.MenuItem
         Me.MenuTCropImg = New System.Windows.Forms.MenuItem
         Me.MenuISkew = New System.Windows.Forms.MenuItem
-        Me.MenuItem22 = New System.Windows.Forms.MenuItem
+        Me.MenuIClean = New System.Windows.Forms.MenuItem
         Me.MenuICSlow = New System.Windows.Forms.MenuItem
         Me.MenuICFast = New System.Windows.Forms.MenuItem
         Me.MenuItem23 = New System.Windows.Forms.MenuItem
@@ -224,7 +224,7 @@ Partial Public Class Form1
         Me.MenuCascade = New System.Windows.Forms.MenuItem
         Me.MenuTile = New System.Windows.Forms.MenuItem
         Me.MenuHelp = New System.Windows.Forms.MenuItem
-        Me.MenuItem14 = New System.Windows.Forms.MenuItem
+        Me.MenuOnlineHelp = New System.Windows.Forms.MenuItem
         Me.MenuAbout = New System.Windows.Forms.MenuItem
         Me.ImageList = New System.Windows.Forms.ImageList(Me.components)
         Me.ToolBar = New System.Windows.Forms.ToolBar
@@ -273,7 +273,7 @@ Partial Public Class Form1
         'MenuFile
         '
         Me.MenuFile.Index = 0
-        Me.MenuFile.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuOpen, Me.MenuClose, Me.MenuSave, Me.MenuSaveAs, Me.MenuItem5, Me.MenuItem12, Me.MenuPrint, Me.MenuItem8, Me.MenuAcquire, Me.MenuSelectTWAIN, Me.MenuItem3, Me.MenuItem15, Me.MenuItem20, Me.MenuExit})
+        Me.MenuFile.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuOpen, Me.MenuClose, Me.MenuSave, Me.MenuSaveAs, Me.MenuItem5, Me.MenuPrinterSetup, Me.MenuPrint, Me.MenuItem8, Me.MenuAcquire, Me.MenuSelectTWAIN, Me.MenuItem3, Me.MenuCombineDIB, Me.MenuItem20, Me.MenuExit})
         Me.MenuFile.Text = "&File"
         '
         'MenuOpen
@@ -302,10 +302,10 @@ Partial Public Class Form1
         Me.MenuItem5.Index = 4
         Me.MenuItem5.Text = "-"
         '
-        'MenuItem12
+        'MenuPrinterSetup
         '
-        Me.MenuItem12.Index = 5
-        Me.MenuItem12.Text = "Printer Setup"
+        Me.MenuPrinterSetup.Index = 5
+        Me.MenuPrinterSetup.Text = "Printer Setup"
         '
         'MenuPrint
         '
@@ -332,10 +332,10 @@ Partial Public Class Form1
         Me.MenuItem3.Index = 10
         Me.MenuItem3.Text = "-"
         '
-        'MenuItem15
+        'MenuCombineDIB
         '
-        Me.MenuItem15.Index = 11
-        Me.MenuItem15.Text = "Combine DIB"
+        Me.MenuCombineDIB.Index = 11
+        Me.MenuCombineDIB.Text = "Combine DIB"
         '
         'MenuItem20
         '
@@ -583,7 +583,7 @@ Partial Public Class Form1
         'MenuTools
         '
         Me.MenuTools.Index = 5
-        Me.MenuTools.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuVPageNext, Me.MenuVPagePrev, Me.MenuItem18, Me.MenuTInsertImage, Me.MenuTDeleteImage, Me.MenuTInsMoveImg, Me.MenuTReorderingChanges, Me.MenuItem2, Me.MenuTCutImg, Me.MenuTCropImg, Me.MenuISkew, Me.MenuItem22, Me.MenuItem23, Me.MenuTDefFileFormat, Me.MenuTSplitTiff})
+        Me.MenuTools.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuVPageNext, Me.MenuVPagePrev, Me.MenuItem18, Me.MenuTInsertImage, Me.MenuTDeleteImage, Me.MenuTInsMoveImg, Me.MenuTReorderingChanges, Me.MenuItem2, Me.MenuTCutImg, Me.MenuTCropImg, Me.MenuISkew, Me.MenuIClean, Me.MenuItem23, Me.MenuTDefFileFormat, Me.MenuTSplitTiff})
         Me.MenuTools.Text = "&Tools"
         '
         'MenuVPageNext
@@ -643,11 +643,11 @@ Partial Public Class Form1
         Me.MenuISkew.Index = 10
         Me.MenuISkew.Text = "&Skew Image"
         '
-        'MenuItem22
+        'MenuIClean
         '
-        Me.MenuItem22.Index = 11
-        Me.MenuItem22.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuICSlow, Me.MenuICFast})
-        Me.MenuItem22.Text = "C&lean Image"
+        Me.MenuIClean.Index = 11
+        Me.MenuIClean.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuICSlow, Me.MenuICFast})
+        Me.MenuIClean.Text = "C&lean Image"
         '
         'MenuICSlow
         '
@@ -693,13 +693,13 @@ Partial Public Class Form1
         'MenuHelp
         '
         Me.MenuHelp.Index = 7
-        Me.MenuHelp.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuItem14, Me.MenuAbout})
+        Me.MenuHelp.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuOnlineHelp, Me.MenuAbout})
         Me.MenuHelp.Text = "&Help"
         '
-        'MenuItem14
+        'MenuOnlineHelp
         '
-        Me.MenuItem14.Index = 0
-        Me.MenuItem14.Text = "&Online Help"
+        Me.MenuOnlineHelp.Index = 0
+        Me.MenuOnlineHelp.Text = "&Online Help"
         '
         'MenuAbout
         '

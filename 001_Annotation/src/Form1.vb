@@ -86,7 +86,7 @@ Public Class Form1
     End Sub
 
     Private Sub MenuIInverse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuIInverse.Click
-        Dim dlg As New FormFTTInverse
+        Dim dlg As New FormFFTInverse
         dlg.pparent = Me
         dlg.ShowDialog()
         UpdateMenu()
@@ -1127,7 +1127,7 @@ Public Class Form1
 
     End Sub
 
-    Private Sub MenuICSlow_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuICSlow.Click
+    Private Sub MenuICSlow_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuICSlow.Click
         CleanImage(True)
     End Sub
 
@@ -1254,7 +1254,7 @@ Public Class Form1
         dlg = Nothing
     End Sub
 
-    Private Sub MenuItem12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem12.Click
+    Private Sub MenuPrinterSetup_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuPrinterSetup.Click
         PrinterSetup()
     End Sub
 
@@ -1263,10 +1263,10 @@ Public Class Form1
         MenuExit_Click(sender, e)
     End Sub
 
-    Private Sub MenuItem14_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem14.Click
+    Private Sub MenuOnlineHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuOnlineHelp.Click
         System.Diagnostics.Process.Start("http://help.imaging-sdk.example/Help/Tools/Document%20Imaging%20SDK%20webhelp/WebHelp/TIFF_VB_NET_Sample.htm")
     End Sub
-    Private Sub MenuItem_CombineDIB_Click(sender As System.Object, e As System.EventArgs) Handles MenuItem15.Click
+    Private Sub MenuCombineDIB_Click(sender As System.Object, e As System.EventArgs) Handles MenuCombineDIB.Click
         Dim l_hDestinationDIB As Long
         Dim l_hSourceDIB As Long = Nothing
         Dim l_hMaskDIB As Long

@@ -24,7 +24,7 @@ Public Class FormWiener
         Me.Close()
     End Sub
 
-    Private Sub FormFTTInverse_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FormWiener_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Combo.Items.Add("FFT processed by SIN and COS functions")
         Combo.Items.Add("FFT processed by Square Roots")
         Combo.SelectedIndex = 0

@@ -54,7 +54,7 @@ Public Class FilterTests
                    Assert.Equal(before, Levels(view))
                    For Each method In {0, 1}
                        Ui.Answer(Sub(dialog)
-                                     Dim form = CType(dialog, FormFTTInverse)
+                                     Dim form = CType(dialog, FormFFTInverse)
                                      form.EDTFile.Text = Point()
                                      form.Combo.SelectedIndex = method
                                      form.Button1.PerformClick()
@@ -91,7 +91,7 @@ Public Class FilterTests
                              End Sub)
                    main.MenuIWiener.PerformClick()
                    Ui.Answer(Sub(dialog)
-                                 Dim form = CType(dialog, FormFTTInverse)
+                                 Dim form = CType(dialog, FormFFTInverse)
                                  form.EDTFile.Text = Point()
                                  form.EDTSpec.Text = "-5"
                                  Ui.Press("OK")

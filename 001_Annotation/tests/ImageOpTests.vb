@@ -112,7 +112,7 @@ Public Class ImageOpTests
                       form.RBTransparent.Checked = Not opaque
                       form.ButtonOK.PerformClick()
                   End Sub)
-        main.MenuItem15.PerformClick()
+        main.MenuCombineDIB.PerformClick()
     End Sub
 
     <Fact>
@@ -159,7 +159,7 @@ Public Class ImageOpTests
                                  form.ButtonOK.PerformClick()
                                  form.ButtonCancel.PerformClick()
                              End Sub)
-                   main.MenuItem15.PerformClick()
+                   main.MenuCombineDIB.PerformClick()
                    Assert.Equal({"The Source file editbox is empty.", "The X offset must be between 0 and  9.", "The offset values must me integer."}, Ui.Messages.ToArray())
                    Assert.Empty(main.MdiChildren)
                End Sub)

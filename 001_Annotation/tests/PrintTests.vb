@@ -25,7 +25,7 @@ Public Class PrintTests
                                  choose.comboBox1.Text = "PDF"
                                  choose.button1.PerformClick()
                              End Sub)
-                   main.MenuItem12.PerformClick()
+                   main.MenuPrinterSetup.PerformClick()
                    Assert.Contains("PDF", listed)
                    Assert.NotEqual(0, Device(main))
                    Ui.Answer(Sub(dialog)
@@ -35,7 +35,7 @@ Public Class PrintTests
                                  Assert.Equal(0, choose.pDev)
                                  choose.button4.PerformClick()
                              End Sub)
-                   main.MenuItem12.PerformClick()
+                   main.MenuPrinterSetup.PerformClick()
                    Assert.Equal(0, Device(main))
                End Sub)
     End Sub
@@ -48,7 +48,7 @@ Public Class PrintTests
                    Dim before = DateTime.Now
                    main.MenuPrint.PerformClick()
                    Ui.Answer(Sub(dialog) CType(dialog, frmPrinterChoose).button1.PerformClick())
-                   main.MenuItem12.PerformClick()
+                   main.MenuPrinterSetup.PerformClick()
                    PressTool(main, main.printButton)
                    Dim until = DateTime.Now.AddSeconds(60)
                    While Printed(before).Length < 2 AndAlso DateTime.Now < until
@@ -73,7 +73,7 @@ Public Class NoPrinterTests
                    Dim main = StartMain()
                    Dim message = "Before you can print, you need to install a printer." & vbCrLf & "To do this, click Start, point to Settings, click Printers, and then double-click Add Printer."
                    Ui.Press("OK")
-                   main.MenuItem12.PerformClick()
+                   main.MenuPrinterSetup.PerformClick()
                    OpenFile(main, MakeBmp(24), 4)
                    Ui.Press("OK")
                    main.MenuPrint.PerformClick()

@@ -1,6 +1,6 @@
 Option Strict Off
 Option Explicit On
-Partial Public Class FormFTTInverse
+Partial Public Class FormFFTInverse
     Inherits System.Windows.Forms.Form
 #Region "Windows Form Designer generated code "
     'Form overrides dispose to clean up the component list.
@@ -100,7 +100,7 @@ Partial Public Class FormFTTInverse
         Me.Combo.Size = New System.Drawing.Size(408, 21)
         Me.Combo.TabIndex = 7
         '
-        'FormFTTInverse
+        'FormFFTInverse
         '
         Me.AcceptButton = Me.Button1
         Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
@@ -109,7 +109,7 @@ Partial Public Class FormFTTInverse
         Me.ControlBox = False
         Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.Combo, Me.EDTSpec, Me.Label2, Me.Button3, Me.EDTFile, Me.Label1, Me.Button2, Me.Button1})
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
-        Me.Name = "FormFTTInverse"
+        Me.Name = "FormFFTInverse"
         Me.ShowInTaskbar = False
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "FFT-Inverse Filter Dialog"

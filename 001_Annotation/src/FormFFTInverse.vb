@@ -1,6 +1,6 @@
 Option Strict Off
 Option Explicit On
-Public Class FormFTTInverse
+Public Class FormFFTInverse
     Public pparent As Form1
 
     Public Sub New()
@@ -12,7 +12,7 @@ Public Class FormFTTInverse
         Me.Close()
     End Sub
 
-    Private Sub FormFTTInverse_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FormFFTInverse_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         'Fill the combo boxes
         Combo.Items.Add("FFT processed by SIN and COS functions")
         Combo.Items.Add("FFT processed by Square Roots")
