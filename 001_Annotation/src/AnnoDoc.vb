@@ -28,32 +28,32 @@ Public Class AnnoDoc
 
     Public Sub OpenDocument(ByVal fileName As String, ByVal format As Int32)
         szFileName = fileName
-        ' Formats 1, 2 and -1 are resolved from the file extension. If that also gives -1, no case
-        ' below matches, m_hDib keeps its current value, and the view is closed.
-        If ((format = 1) Or (format = 2) Or (format = -1)) Then
+        ' Formats 1, 2 (all image formats, all files) and UNDEFINED are resolved from the file
+        ' extension. If that also gives UNDEFINED, no case below matches, m_hDib keeps its current value, and the view is closed.
+        If ((format = 1) Or (format = 2) Or (format = FormatType.UNDEFINED)) Then
             format = SearchFileFormat(fileName)
         End If
 
         Select Case format
-            Case 3, 9, 10, 11
+            Case FormatType.TIF, FormatType.TIF_GAMMA, FormatType.TIF_BICOM, FormatType.TIF_DIALOGIC
                 Dim bv As Object
                 bv = CreateObject("BITIFF.BITiffCtrl.1")
                 m_hDib = bv.LoadTiffIntoDIB(fileName, 0, False)
                 CurrentView.m_nNumOfPages = bv.GetNumberOfImagesInTiffFile(fileName)
-                ' Maps the file format to the view's image type: 3→1, 10→7, 11→8, 9→9. LoadPage
-                ' reads this type to choose its loader.
-                If (3 = format) Then
-                    CurrentView.m_ImageType = 1
-                ElseIf (10 = format) Then
-                    CurrentView.m_ImageType = 7
-                ElseIf (11 = format) Then
-                    CurrentView.m_ImageType = 8
-                ElseIf (9 = format) Then
-                    CurrentView.m_ImageType = 9
+                ' Maps the file format to the view's image type. LoadPage reads this type to choose
+                ' its loader.
+                If (FormatType.TIF = format) Then
+                    CurrentView.m_ImageType = ImageType.TIFF
+                ElseIf (FormatType.TIF_BICOM = format) Then
+                    CurrentView.m_ImageType = ImageType.BICOM
+                ElseIf (FormatType.TIF_DIALOGIC = format) Then
+                    CurrentView.m_ImageType = ImageType.DIALOGIC
+                ElseIf (FormatType.TIF_GAMMA = format) Then
+                    CurrentView.m_ImageType = ImageType.GAMMA
                 End If
                 CurrentView.m_nCurrentImage = 0
                 bv = Nothing
-            Case 4
+            Case FormatType.BMP
                 Dim objBMP As Object
                 Dim lphDib32 As Int32
                 objBMP = CreateObject("BIDIB.BIDIBCtrl.1")
@@ -70,18 +70,18 @@ Public Class AnnoDoc
                 Else
                     m_hDib = objBMP.LoadDIBFromFile(fileName)
                 End If
-                CurrentView.m_ImageType = 2
+                CurrentView.m_ImageType = ImageType.BMP
                 CurrentView.m_nCurrentImage = 0
                 objBMP = Nothing
-            Case 5
+            Case FormatType.CAL
                 Dim objTiff As Object
                 objTiff = CreateObject("BITIFF.BITiffCtrl.1")
                 m_hDib = objTiff.LoadCALS(fileName, False)
                 CurrentView.m_nNumOfPages = 1
-                CurrentView.m_ImageType = 3
+                CurrentView.m_ImageType = ImageType.CALS
                 CurrentView.m_nCurrentImage = 0
                 objTiff = Nothing
-            Case 6
+            Case FormatType.RAW
                 Dim NewCCittFSU As FormCCITT
                 NewCCittFSU = New FormCCITT
                 If (NewCCittFSU.ShowDialog() = DialogResult.OK) Then
@@ -93,11 +93,11 @@ Public Class AnnoDoc
                         m_hDib = objRaw.DecodeCcittImageFrom(fileName, NewCCittFSU.nCompType, newCcittParam.loffset, newCcittParam.lWidth, newCcittParam.lHeight, newCcittParam.nBitOrder, newCcittParam.nByteOrder)
                         objRaw = Nothing
                         CurrentView.m_nNumOfPages = 1
-                        CurrentView.m_ImageType = 4
+                        CurrentView.m_ImageType = ImageType.RAW
                         CurrentView.m_nCurrentImage = 0
                     End If
                 End If
-            Case 7
+            Case FormatType.ICA
                 Dim myICCITTFSU As FormIBMMMR
                 myICCITTFSU = New FormIBMMMR
                 If (myICCITTFSU.ShowDialog() = DialogResult.OK) Then
@@ -109,18 +109,18 @@ Public Class AnnoDoc
                         If (newMyCcittParam.ShowDialog() = DialogResult.OK) Then
                             m_hDib = objIcaRaw.DecodeMMRImage(fileName, myICCITTFSU.nCompType, newMyCcittParam.loffset, newMyCcittParam.lWidth, newMyCcittParam.lHeight, newMyCcittParam.nBitOrder, newMyCcittParam.nByteOrder)
                             CurrentView.m_nNumOfPages = 1
-                            CurrentView.m_ImageType = 5
+                            CurrentView.m_ImageType = ImageType.MMR
                             CurrentView.m_nCurrentImage = 0
                         End If
                     Else
                         m_hDib = objIcaRaw.DecodeMMRImage(fileName, myICCITTFSU.nCompType, 0, 0, 0, 0, 0)
                         CurrentView.m_nNumOfPages = 1
-                        CurrentView.m_ImageType = 5
+                        CurrentView.m_ImageType = ImageType.MMR
                         CurrentView.m_nCurrentImage = 0
                     End If
                     objIcaRaw = Nothing
                 End If
-            Case 8
+            Case FormatType.TXT
                 Dim TextParams As Int32() = New Int32(1) {}
                 Dim newtextform As New FormText
                 newtextform.filename = fileName
@@ -129,7 +129,7 @@ Public Class AnnoDoc
                     objImgTxt = CreateObject("BITIFF.BITiffCtrl.1")
                     m_hDib = objImgTxt.CreateDIBFaxPageFromASCII(1, TextParams(0), fileName, newtextform.PageWidth, newtextform.PageLength, newtextform.Xmargin, newtextform.Ymargin, newtextform.TypeFace, newtextform.FontPointSize, newtextform.XDPI, newtextform.YDPI, newtextform.LineSpace, newtextform.TabArray(0), newtextform.Flags)
                     CurrentView.m_nNumOfPages = 1
-                    CurrentView.m_ImageType = 6
+                    CurrentView.m_ImageType = ImageType.TXT
                     CurrentView.m_nCurrentImage = 0
                     objImgTxt = Nothing
                 End If
@@ -138,7 +138,7 @@ Public Class AnnoDoc
         ' closes the view.
         If (m_hDib = 0) Then
             CurrentView.m_nNumOfPages = 0
-            CurrentView.m_ImageType = -1
+            CurrentView.m_ImageType = ImageType.UNDEFINED
             CurrentView.Close()
             mainWin.Refresh()
         Else
@@ -215,27 +215,27 @@ Public Class AnnoDoc
 
     Private Function SearchFileFormat(ByVal file As String) As Int32
         Dim szExt As String
-        Dim fileFormat As Int32 = -1
+        Dim fileFormat As Int32 = FormatType.UNDEFINED
 
         ' Uppercases and compares only the last four characters, so both ".tif" and ".tiff" map to
-        ' format 3. A name shorter than four characters makes Substring throw. An unrecognised
-        ' ending returns -1.
+        ' TIF. A name shorter than four characters makes Substring throw. An unrecognised ending
+        ' returns UNDEFINED.
         szExt = file.ToUpper.Substring(file.Length - 4, 4)
         Select Case szExt
             Case "TIFF"
-                fileFormat = 3
+                fileFormat = FormatType.TIF
             Case ".TIF"
-                fileFormat = 3
+                fileFormat = FormatType.TIF
             Case ".BMP"
-                fileFormat = 4
+                fileFormat = FormatType.BMP
             Case ".CAL"
-                fileFormat = 5
+                fileFormat = FormatType.CAL
             Case ".RAW"
-                fileFormat = 6
+                fileFormat = FormatType.RAW
             Case ".ICA"
-                fileFormat = 7
+                fileFormat = FormatType.ICA
             Case ".TXT"
-                fileFormat = 8
+                fileFormat = FormatType.TXT
         End Select
         Return fileFormat
     End Function

@@ -4,7 +4,7 @@ Imports System.IO
 Public Class AnnoView
     Public m_nNumOfPages As Short
     Public m_nCurrentImage As Short
-    Public m_ImageType As Short '(BICOLOR,BIPALETTE,BIRGB,BIFND,BICCITT))
+    Public m_ImageType As Short ' an ImageType
     Public CurrentRStamp As Short
     Dim myDoc As AnnoDoc
     Dim mainWin As Form1
@@ -60,28 +60,27 @@ Public Class AnnoView
         ' every unqualified Tiff in this method is the COM object created below.
         hDib = Me.Tiff.hDib
         If (hDib <> 0) Then
-            ' Type codes here: 1 and 9 insert the page into a TIFF, 2 bitmap, 3 CALS, 4 CCITT, 5
-            ' MMR, 7 Bicom TIFF, 8 Dialogic TIFF. Any other value writes nothing, and only a
-            ' successful write marks the document clean.
+            ' TIFF and GammaLink pages are inserted into the TIFF file. Any other type writes
+            ' nothing, and only a successful write marks the document clean.
             Select Case m_ImageType
-                Case 1, 9
+                Case ImageType.TIFF, ImageType.GAMMA
                     Tiff = CreateObject("BITIFF.BITiffCtrl.1")
                     ' 201 is the code GetCompression returns for an uncompressed page (tag value
                     ' 1).
                     bAns = Tiff.InsertTiffImage(myDoc.szFileName, hDib, 201, False, 1, m_nCurrentImage, False, True)
                     Tiff = Nothing
                     Exit Select
-                Case 2
+                Case ImageType.BMP
                     Command = CreateObject("BIDIB.BIDIBCtrl.1")
                     bAns = Command.SaveDIB(myDoc.szFileName, hDib)
                     Command = Nothing
                     Exit Select
-                Case 3
+                Case ImageType.CALS
                     Tiff = CreateObject("BITIFF.BITiffCtrl.1")
                     bAns = Tiff.SaveCALS(myDoc.szFileName, hDib, 90, 270, False)
                     Tiff = Nothing
                     Exit Select
-                Case 4
+                Case ImageType.RAW
                     Dim dlg As New FormCCITT
                     ' Cancelling the dialog writes nothing.
                     If dlg.ShowDialog = DialogResult.OK Then
@@ -90,7 +89,7 @@ Public Class AnnoView
                         Tiff = Nothing
                         Exit Select
                     End If
-                Case 5
+                Case ImageType.MMR
                     Dim dlg As New FormIBMMMR
                     If dlg.ShowDialog = DialogResult.OK Then
                         Tiff = CreateObject("BITIFF.BITiffCtrl.1")
@@ -98,11 +97,11 @@ Public Class AnnoView
                         Tiff = Nothing
                         Exit Select
                     End If
-                Case 7
+                Case ImageType.BICOM
                     Tiff = CreateObject("BITIFF.BITiffCtrl.1")
                     bAns = Tiff.SaveDIBInBicomTiffFile(myDoc.szFileName, hDib)
                     Tiff = Nothing
-                Case 8
+                Case ImageType.DIALOGIC
                     Tiff = CreateObject("BITIFF.BITiffCtrl.1")
                     ' 206 is the code GetCompression returns for CCITT Group 3 (tag value 3).
                     bAns = Tiff.SaveDIBInDialogicTiffFile(myDoc.szFileName, hDib, 206)
@@ -287,15 +286,15 @@ Public Class AnnoView
                         If Me.Tiff.ImageWidth <> 1728 Then
                             nHeight = Me.Tiff.ImageHeight
                             Command = CreateObject("BIDIB.BIDIBCtrl.1")
-                            nWidth = CInt(Command.ScaleDIB(hDib, 0, 1728, nHeight))
+                            nWidth = Command.ScaleDIB(hDib, 0, 1728, nHeight)
                             Command = Nothing
                             bContinue = True
                         End If
                         If (nWidth And bContinue) Then
                             Me.Tiff.hDib = nWidth
-                            bAns = Tiff.SaveDIBInDialogicTiffFile(fileName, nWidth, CType(206, BIDISPLib.enumCompressionModes))
+                            bAns = Tiff.SaveDIBInDialogicTiffFile(fileName, nWidth, BIDISPLib.enumCompressionModes.COMPRESSION_GROUP3)
                         Else
-                            bAns = Tiff.SaveDIBInDialogicTiffFile(fileName, hDib, CType(206, BIDISPLib.enumCompressionModes))
+                            bAns = Tiff.SaveDIBInDialogicTiffFile(fileName, hDib, BIDISPLib.enumCompressionModes.COMPRESSION_GROUP3)
                         End If
                         If bAns Then bAns = Tiff.UpdatePageNumbers(fileName)
                         Me.Cursor = Cursors.Default
@@ -319,7 +318,7 @@ Public Class AnnoView
                     ' Save dispatches on m_ImageType, so after a successful Save As the filter
                     ' is stored as the image type of its format, which the next Save writes.
                     ' Filter 20 is stored as 22.
-                    m_ImageType = Choose(filter, 1, 2, 2, 3, 4, 5, 9, 7, 8)
+                    m_ImageType = Choose(filter, ImageType.TIFF, ImageType.BMP, ImageType.BMP, ImageType.CALS, ImageType.RAW, ImageType.MMR, ImageType.GAMMA, ImageType.BICOM, ImageType.DIALOGIC)
                 End If
 
             End If
@@ -386,39 +385,39 @@ Public Class AnnoView
 
         If newDib Then
             Select Case m_ImageType
-                Case 1, 9
+                Case ImageType.TIFF, ImageType.GAMMA
                     Tiff = CreateObject("BITIFF.BITiffCtrl.1")
                     ' Reuses the page's current compression so the rewritten page keeps its
                     ' encoding, whereas Save always passes 201.
                     bAns = Tiff.InsertTiffImage(myDoc.szFileName, newDib, GetCompression(), False, 1, m_nCurrentImage, False, True)
                     Tiff = Nothing
-                Case 2
+                Case ImageType.BMP
                     Command = CreateObject("BIDIB.BIDIBCtrl.1")
                     bAns = Command.SaveDIB(myDoc.szFileName, newDib)
                     Command = Nothing
-                Case 3
+                Case ImageType.CALS
                     Tiff = CreateObject("BITIFF.BITiffCtrl.1")
                     bAns = Tiff.SaveCALS(myDoc.szFileName, newDib, 90, 270, False)
                     Tiff = Nothing
-                Case 4
+                Case ImageType.RAW
                     Dim dlg As New FormCCITT
                     If dlg.ShowDialog = DialogResult.OK Then
                         Tiff = CreateObject("BITIFF.BITiffCtrl.1")
                         bAns = Tiff.EncodeCcittImage(myDoc.szFileName, newDib, dlg.nCompType)
                         Tiff = Nothing
                     End If
-                Case 5
+                Case ImageType.MMR
                     Dim dlg As New FormIBMMMR
                     If dlg.ShowDialog = DialogResult.OK Then
                         Tiff = CreateObject("BITIFF.BITiffCtrl.1")
                         bAns = Tiff.EncodeMMRImage(myDoc.szFileName, newDib, dlg.nCompType)
                         Tiff = Nothing
                     End If
-                Case 7
+                Case ImageType.BICOM
                     Tiff = CreateObject("BITIFF.BITiffCtrl.1")
                     bAns = Tiff.SaveDIBInBicomTiffFile(myDoc.szFileName, newDib)
                     Tiff = Nothing
-                Case 8
+                Case ImageType.DIALOGIC
                     Tiff = CreateObject("BITIFF.BITiffCtrl.1")
                     bAns = Tiff.SaveDIBInDialogicTiffFile(myDoc.szFileName, newDib, 206)
                     Tiff = Nothing
@@ -486,9 +485,6 @@ Public Class AnnoView
 
 
     Private Sub Tiff_MouseUpEvent(ByVal sender As Object, ByVal e As AxBIDISPLib._DBIDispEvents_MouseUpEvent) Handles Tiff.MouseUpEvent
-        Dim bAns As Boolean
-        bAns = False
-
         If (Tiff.Zoom = 0) And Tiff.Magnify = 0 Then
             Dim hdc As Integer
             Dim nWidth As Integer = 0
@@ -508,9 +504,6 @@ Public Class AnnoView
     End Sub
 
     Private Sub Tiff_DblClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Tiff.DblClick
-        Dim bAns As Boolean
-        bAns = False
-
         ' Double-click also needs mapping mode off.
         If (Tiff.Zoom = 0) And Tiff.Magnify = 0 And Tiff.Mapping = False Then
             Dim hdc As Integer
@@ -590,11 +583,11 @@ Public Class AnnoView
     Private Sub Tiff_Cutting(ByVal sender As Object, ByVal e As AxBIDISPLib._DBIDispEvents_CuttingEvent) Handles Tiff.Cutting
         If (e.hDib1 > 0) Then
             Dim doc As AnnoDoc = mainWin.CreateDocument
-            doc.SetDIB(CInt(e.hDib1), "Untitled1")
+            doc.SetDIB(e.hDib1, "Untitled1")
         End If
         If (e.hDib2 > 0) Then
             Dim doc As AnnoDoc = mainWin.CreateDocument
-            doc.SetDIB(CInt(e.hDib2), "Untitled2")
+            doc.SetDIB(e.hDib2, "Untitled2")
         End If
         mainWin.UpdateMenu()
         mainWin.MenuTCutImg.Checked = False

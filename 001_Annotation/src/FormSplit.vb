@@ -21,7 +21,7 @@ Public Class FormSplit
         m_bOK = False
 
         ' For any other image type the source stays empty and the page list unfilled.
-        If M_FormAnno.m_ImageType <> 1 Then
+        If M_FormAnno.m_ImageType <> ImageType.TIFF Then
             Exit Sub
         End If
 

@@ -1,7 +1,7 @@
 #Region "FormatType"
 
 ''' <summary>
-''' Members after TIF count up from 3: BMP is 4 and TIF_DIALOGIC is 10.
+''' Members after TIF count up from 3: BMP is 4 and TIF_DIALOGIC is 11.
 ''' </summary>
 Public Enum FormatType
     UNDEFINED = -1
