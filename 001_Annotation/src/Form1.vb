@@ -813,10 +813,10 @@ Public Class Form1
     End Sub
 
     Private Sub Dimension()
-        Dim prtView As FormInfo
-        prtView = New FormInfo
-        prtView.pparent = Me
-        prtView.ShowDialog()
+        Dim dlg As FormInfo
+        dlg = New FormInfo
+        dlg.pparent = Me
+        dlg.ShowDialog()
     End Sub
     Private Sub MenuIDimension_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuIDimension.Click
         Dimension()
@@ -854,10 +854,10 @@ Public Class Form1
     End Sub
 
     Private Sub ToGray()
-        Dim prtView As FormConvert
-        prtView = New FormConvert
-        prtView.pparent = Me
-        prtView.ShowDialog()
+        Dim dlg As FormConvert
+        dlg = New FormConvert
+        dlg.pparent = Me
+        dlg.ShowDialog()
         UpdateMenu()
     End Sub
     Private Sub MenuICMonotoGray_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuICMonotoGray.Click
@@ -865,17 +865,17 @@ Public Class Form1
     End Sub
 
     Private Sub To24Bit()
-        Dim objScan As Object
+        Dim objDib As Object
         Dim currView As AnnoView
         Dim hDib As Integer
         currView = CType(ActiveMdiChild, AnnoView)
         hDib = currView.Tiff.hDib
         If hDib <> 0 Then
-            objScan = CreateObject("BIDIB.BIDIBCtrl.1")
+            objDib = CreateObject("BIDIB.BIDIBCtrl.1")
             ' The converter returns a new handle, or 0 on failure. On failure the view keeps its
             ' old image, because the handle is assigned only when nonzero.
-            hDib = objScan.Convert8to24(hDib)
-            objScan = Nothing
+            hDib = objDib.Convert8to24(hDib)
+            objDib = Nothing
             If hDib <> 0 Then
                 currView.Tiff.hDib = hDib
                 ' The color depth has changed, so the menus are refreshed to match the new depth.
@@ -889,10 +889,10 @@ Public Class Form1
     End Sub
 
     Private Sub Halftone()
-        Dim prtView As FormHalftone
-        prtView = New FormHalftone
-        prtView.pparent = Me
-        prtView.ShowDialog()
+        Dim dlg As FormHalftone
+        dlg = New FormHalftone
+        dlg.pparent = Me
+        dlg.ShowDialog()
         UpdateMenu()
     End Sub
     Private Sub MenuIHalftone_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuIHalftone.Click
@@ -900,10 +900,10 @@ Public Class Form1
     End Sub
 
     Private Sub Skew()
-        Dim prtView As FormSkew
-        prtView = New FormSkew
-        prtView.pparent = Me
-        prtView.ShowDialog()
+        Dim dlg As FormSkew
+        dlg = New FormSkew
+        dlg.pparent = Me
+        dlg.ShowDialog()
         UpdateMenu()
     End Sub
     Private Sub MenuISkew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuISkew.Click
@@ -911,40 +911,40 @@ Public Class Form1
     End Sub
 
     Private Sub ScaleProc()
-        Dim prtView As FormScale
-        prtView = New FormScale
-        prtView.pparent = Me
-        prtView.ShowDialog()
+        Dim dlg As FormScale
+        dlg = New FormScale
+        dlg.pparent = Me
+        dlg.ShowDialog()
     End Sub
     Private Sub MenuIScale_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuIScale.Click
         ScaleProc()
     End Sub
 
     Private Sub CleanImage(ByVal bSlow As Boolean)
-        Dim prtView As FormClean
-        prtView = New FormClean
+        Dim dlg As FormClean
+        dlg = New FormClean
         ' True selects cleaning every pixel and False the specified pixels, matching the two Clean
         ' Image menu items.
-        prtView.method = bSlow
-        prtView.pparent = Me
-        prtView.ShowDialog()
+        dlg.method = bSlow
+        dlg.pparent = Me
+        dlg.ShowDialog()
     End Sub
 
     Private Sub Flip(ByVal bHoriz As Boolean)
-        Dim objScan As Object
+        Dim objDib As Object
         Dim currView As AnnoView
         Dim hDib As Integer
         currView = CType(ActiveMdiChild, AnnoView)
         hDib = currView.Tiff.hDib
         If hDib <> 0 Then
             Me.Cursor = Cursors.WaitCursor
-            objScan = CreateObject("BIDIB.BIDIBCtrl.1")
+            objDib = CreateObject("BIDIB.BIDIBCtrl.1")
             If bHoriz Then
-                hDib = objScan.FlipDIBHorizontal(hDib)
+                hDib = objDib.FlipDIBHorizontal(hDib)
             Else
-                hDib = objScan.FlipDIBVertical(hDib)
+                hDib = objDib.FlipDIBVertical(hDib)
             End If
-            objScan = Nothing
+            objDib = Nothing
             Me.Cursor = Cursors.Default
             ' A zero handle means the operation failed, and the image is left as it was.
             If hDib <> 0 Then
@@ -971,24 +971,24 @@ Public Class Form1
     End Sub
 
     Private Sub Rotate(ByVal rot As Short)
-        Dim objScan As Object
+        Dim objDib As Object
         Dim currView As AnnoView
         Dim hDib As Integer
         currView = CType(ActiveMdiChild, AnnoView)
         hDib = currView.Tiff.hDib
         If hDib <> 0 Then
-            objScan = CreateObject("BIDIB.BIDIBCtrl.1")
+            objDib = CreateObject("BIDIB.BIDIBCtrl.1")
             ' 1, 2 and 3 select 90, 180 and 270 degrees.
             Select Case rot
                 Case 1
-                    hDib = objScan.RotateDIB90(hDib)
+                    hDib = objDib.RotateDIB90(hDib)
                 Case 2
-                    hDib = objScan.RotateDIB180(hDib)
+                    hDib = objDib.RotateDIB180(hDib)
                 Case 3
-                    hDib = objScan.RotateDIB270(hDib)
+                    hDib = objDib.RotateDIB270(hDib)
             End Select
 
-            objScan = Nothing
+            objDib = Nothing
             If hDib <> 0 Then
                 currView.GetDocument.isDirty = True
                 currView.Tiff.hDib = hDib
@@ -1136,7 +1136,7 @@ Public Class Form1
     End Sub
 
     Private Sub MenuIC32to24_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuIC32to24.Click
-        Dim objScan As Object
+        Dim objDib As Object
         Dim currView As AnnoView
         Dim hDib As Integer
         currView = CType(ActiveMdiChild, AnnoView)
@@ -1145,9 +1145,9 @@ Public Class Form1
         ' conversion that returns 0 is handled the same way.
         If hDib > 0 Then
             Me.Cursor = Cursors.WaitCursor
-            objScan = CreateObject("BIDIB.BIDIBCtrl.1")
-            hDib = objScan.Convert32BitDIBTo24Bit(hDib)
-            objScan = Nothing
+            objDib = CreateObject("BIDIB.BIDIBCtrl.1")
+            hDib = objDib.Convert32BitDIBTo24Bit(hDib)
+            objDib = Nothing
             Me.Cursor = Cursors.Default
         End If
         If hDib > 0 Then
@@ -1187,9 +1187,9 @@ Public Class Form1
                 EnableItems()
             End If
             tmpDoc = CreateDocument()
-            ' 3 is the position of the TIFF entry in the Open filter list: 1 all image formats, 2
-            ' all files, 3 TIFF.
-            tmpDoc.OpenDocument(curFile, 3)
+            ' TIF (3) is also the position of the TIFF entry in the Open filter list: 1 all image
+            ' formats, 2 all files, 3 TIFF.
+            tmpDoc.OpenDocument(curFile, FormatType.TIF)
             tmpDoc.CurrentView.WindowState = FormWindowState.Maximized
             UpdateMenu()
         End If
@@ -1370,7 +1370,7 @@ Public Class Form1
     End Sub
     Private Sub MenuTSplitTiff_Click(sender As System.Object, e As System.EventArgs) Handles MenuTSplitTiff.Click
         Dim dlg As FormSplit
-        Dim objScan As Object
+        Dim objTiff As Object
         Dim bResult As Boolean
         Dim currView As AnnoView
 
@@ -1381,9 +1381,9 @@ Public Class Form1
         dlg.ShowDialog()
         If dlg.m_bOK Then
             Me.Cursor = Cursors.WaitCursor
-            objScan = CreateObject("BITIFF.BITiffCtrl.1")
-            bResult = objScan.SplitTiffFile(dlg.m_szSrcFileName, dlg.m_szNewFileName, dlg.m_iSplitPage)
-            objScan = Nothing
+            objTiff = CreateObject("BITIFF.BITiffCtrl.1")
+            bResult = objTiff.SplitTiffFile(dlg.m_szSrcFileName, dlg.m_szNewFileName, dlg.m_iSplitPage)
+            objTiff = Nothing
             If bResult Then
                 currView.ReloadDocument()
                 ' The wait cursor is reset in both branches before the message box appears.
@@ -1398,16 +1398,16 @@ Public Class Form1
     End Sub
 
     Private Sub MenuTReorderingChanges_Click(sender As System.Object, e As System.EventArgs) Handles MenuTReorderingChanges.Click
-        Dim objScan As Object
+        Dim objTiff As Object
         Dim bResult As Boolean
         Dim currView As AnnoView
         currView = CType(ActiveMdiChild, AnnoView)
         Me.Cursor = Cursors.WaitCursor
-        objScan = CreateObject("BITIFF.BITiffCtrl.1")
+        objTiff = CreateObject("BITIFF.BITiffCtrl.1")
         ' Reordering works on the file on disk, named by the document, so the view is reloaded
         ' afterwards to show the result.
-        bResult = objScan.ReorderTiffFile(currView.GetDocument.szFileName)
-        objScan = Nothing
+        bResult = objTiff.ReorderTiffFile(currView.GetDocument.szFileName)
+        objTiff = Nothing
         Me.Cursor = Cursors.Default
         If bResult Then
             currView.ReloadDocument()
@@ -1418,24 +1418,24 @@ Public Class Form1
     End Sub
 
     Private Sub MenuTInsertImage_Click(sender As System.Object, e As System.EventArgs) Handles MenuTInsertImage.Click
-        Dim prtView As FormInsertImage
-        prtView = New FormInsertImage
-        prtView.pparent = Me
-        prtView.ShowDialog()
+        Dim dlg As FormInsertImage
+        dlg = New FormInsertImage
+        dlg.pparent = Me
+        dlg.ShowDialog()
     End Sub
 
     Private Sub MenuTDeleteImage_Click(sender As System.Object, e As System.EventArgs) Handles MenuTDeleteImage.Click
-        Dim prtView As FormDeleteImage
-        prtView = New FormDeleteImage
-        prtView.pparent = Me
-        prtView.ShowDialog()
+        Dim dlg As FormDeleteImage
+        dlg = New FormDeleteImage
+        dlg.pparent = Me
+        dlg.ShowDialog()
     End Sub
 
     Private Sub MenuTInsMoveImg_Click(sender As System.Object, e As System.EventArgs) Handles MenuTInsMoveImg.Click
-        Dim prtView As FormInsertMove
-        prtView = New FormInsertMove
-        prtView.pparent = Me
-        prtView.ShowDialog()
+        Dim dlg As FormInsertMove
+        dlg = New FormInsertMove
+        dlg.pparent = Me
+        dlg.ShowDialog()
     End Sub
 
     Private Sub MenuTCutImg_Click(sender As System.Object, e As System.EventArgs) Handles MenuTCutImg.Click
@@ -1473,10 +1473,10 @@ Public Class Form1
     End Sub
 
     Private Sub MenuTDefFileFormat_Click(sender As System.Object, e As System.EventArgs) Handles MenuTDefFileFormat.Click
-        Dim prtView As FormDefExt
-        prtView = New FormDefExt
-        prtView.pparent = Me
-        prtView.ShowDialog()
+        Dim dlg As FormDefExt
+        dlg = New FormDefExt
+        dlg.pparent = Me
+        dlg.ShowDialog()
     End Sub
 
 

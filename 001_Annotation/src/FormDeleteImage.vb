@@ -26,13 +26,13 @@ Public Class FormDeleteImage
         Dim fastdelete As Boolean
         Dim myTiff As Object
         Dim ret As Boolean
-        Dim b_from_pos As Double
+        Dim d_from_pos As Double
         Dim i_from_pos As Long
-        b_from_pos = Val(TextBoxDelIndex.Text)
-        i_from_pos = Int(b_from_pos)
+        d_from_pos = Val(TextBoxDelIndex.Text)
+        i_from_pos = Int(d_from_pos)
         ' Val turns "2.5" into 2.5, which Int truncates to 2, so the mismatch rejects fractions;
         ' empty or non-numeric text gives 0 and fails the lower bound.
-        If i_from_pos <> b_from_pos Or i_from_pos < 1 Or i_from_pos > iMaxPage Then
+        If i_from_pos <> d_from_pos Or i_from_pos < 1 Or i_from_pos > iMaxPage Then
             MsgBox("Image number must be an integer number between 1 and " & Str(iMaxPage) & " !")
             TextBoxDelIndex.Focus()
             Exit Sub

@@ -44,7 +44,7 @@ Public Class FormFFTInverse
 
         Dim hDib1, hDib As Integer
         Dim nSpec As Integer
-        Dim BIDib, BIDibInv As Object
+        Dim BIDib, BIFilter As Object
         Dim myview As AnnoView
 
         On Error GoTo L0
@@ -79,11 +79,11 @@ Public Class FormFFTInverse
             Exit Sub
         End If
 
-        BIDibInv = CreateObject("BIFILTER.BIFilterCtrl.1")
+        BIFilter = CreateObject("BIFILTER.BIFilterCtrl.1")
         ' The method code is the reverse of the spectrum dialog's: index 0 (SIN and COS) sends 1,
         ' and index 1 (square roots) sends 0.
-        hDib = BIDibInv.FreqDIBInverse(hDib, hDib1, 1 - Combo.SelectedIndex, nSpec)
-        BIDibInv = Nothing
+        hDib = BIFilter.FreqDIBInverse(hDib, hDib1, 1 - Combo.SelectedIndex, nSpec)
+        BIFilter = Nothing
         Me.Cursor = Cursors.Default
 
         If hDib Then

@@ -27,7 +27,6 @@ Public Class FormInfo
 	Private Sub FormInfo_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 		Dim av As AnnoView
 		av =CType(pparent.ActiveMdiChild,AnnoView)
-		av =CType(pparent.ActiveMdiChild,AnnoView)
 		fileName.Text = av.GetDocument().szFileName
 		' Base 10 gives plain decimal digits, so a width of 1024 shows "1024".
 		Lwidth.Text = Convert.ToString(av.Tiff.ImageWidth, 10)

@@ -46,8 +46,8 @@ Public Class FormInsertImage
             Exit Sub
         End If
 
-        bFast = IIf(RBFast.Checked = True, True, False)
-        bBefore = IIf(RBBefore.Checked = True, True, False)
+        bFast = RBFast.Checked
+        bBefore = RBBefore.Checked
         If bBefore Then
             ' Before page N passes N-1 and After passes N, so Before 3 gives 2 and After 3 gives
             ' 3.

@@ -56,20 +56,20 @@ Public Class FormInsertMove
         Dim DibHandle As Long
         Dim ret As Boolean
 
-        Dim num As Double
+        Dim dblFrom As Double
         Dim numfrom As Long
-        Dim num2 As Double
+        Dim dblTo As Double
         Dim numto As Long
 
         'Get the page numbers
-        num = Val(TextBoxImgFrom.Text)
-        numfrom = Int(num)
-        num2 = Val(TextBoxImgTo.Text)
-        numto = Int(num2)
+        dblFrom = Val(TextBoxImgFrom.Text)
+        numfrom = Int(dblFrom)
+        dblTo = Val(TextBoxImgTo.Text)
+        numto = Int(dblTo)
 
         ' Int differing from Val rejects fractions such as 2.5; empty or non-numeric text gives 0
         ' and fails the lower bound.
-        If (numfrom <> num) Or (numfrom < 1) Or (numfrom > iMaxPage) Then
+        If (numfrom <> dblFrom) Or (numfrom < 1) Or (numfrom > iMaxPage) Then
             ' Str puts a leading space before positive numbers, so Trim$ removes it here.
             MsgBox("Image number must be an integer number between 1 and " & Trim$(Str(iMaxPage)) & " !", MsgBoxStyle.Exclamation)
             'Check for valid image page number.
@@ -79,7 +79,7 @@ Public Class FormInsertMove
             '   then exit and wait for revised user input.
         End If
 
-        If (numto <> num2) Or (numto < 1) Or (numto > iMaxPage) Then
+        If (numto <> dblTo) Or (numto < 1) Or (numto > iMaxPage) Then
             MsgBox("Image number must be an integer number between 1 and " & Trim$(Str(iMaxPage)) & " !", MsgBoxStyle.Exclamation)
             'Check for valid image page number.
             TextBoxImgTo.Focus()

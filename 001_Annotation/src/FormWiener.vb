@@ -65,18 +65,18 @@ Public Class FormWiener
 
         Dim bifilterCtrl As Object
         Dim bidibCtrl As Object
-        Dim m_degint As Integer
+        Dim hDibResult As Integer
         Dim hDib2 As Integer
         Dim hDib As Integer
-        Dim m_appParm As Double
-        Dim m_spectraint As Integer
+        Dim dNoiseRatio As Double
+        Dim nSpec As Integer
         Dim pt As AnnoView
 
-        m_spectraint = CInt(EDTSpec.text)
-        m_appParm = CDbl(EDTNoise.text)
+        nSpec = CInt(EDTSpec.text)
+        dNoiseRatio = CDbl(EDTNoise.text)
         ' Only negative values are rejected here; MaxLength 4 already limits typed input to four
         ' characters, such as 9999.
-        If (m_spectraint < 0) Then
+        If (nSpec < 0) Then
             MsgBox("Please enter integer between 0 and 10000.", MsgBoxStyle.Exclamation)
             EDTSpec.Focus()
             Return
@@ -102,13 +102,13 @@ Public Class FormWiener
         'Then apply the Wiener filter
         bifilterCtrl = CreateObject("BIFILTER.BIFilterCtrl.1")
         ' Index 0 (sin and cos) passes 1 and index 1 (square roots) passes 0.
-        m_degint = bifilterCtrl.FreqDIBWiener(hDib, hDib2, m_appParm, 1 - Combo.SelectedIndex, m_spectraint)
+        hDibResult = bifilterCtrl.FreqDIBWiener(hDib, hDib2, dNoiseRatio, 1 - Combo.SelectedIndex, nSpec)
         bifilterCtrl = Nothing
         Me.Cursor = System.Windows.Forms.Cursors.Default
 
         'Success?
-        If (m_degint <> 0) Then
-            pt.Tiff.hDib = m_degint
+        If (hDibResult <> 0) Then
+            pt.Tiff.hDib = hDibResult
             pt.GetDocument().isDirty = True
         End If
 

@@ -21,7 +21,7 @@ Public Class frmPrinterChoose
                 showable = False
                 ' Jumping past the Try skips the later showable = True, so Shows never opens the
                 ' dialog when no printer is installed.
-                GoTo abc
+                GoTo Finish
             Else
                 ' Text is set on each pass, so the last installed printer ends up selected.
                 For Each printer In System.Drawing.Printing.PrinterSettings.InstalledPrinters
@@ -35,7 +35,7 @@ Public Class frmPrinterChoose
             MessageBox.Show("Before you can print, you need to install a printer." & Chr(13) & Chr(10) & "To do this, click Start, point to Settings, click Printers, and then double-click Add Printer.", "TIFF Sample")
             showable = False
         End Try
-abc:
+Finish:
         ' The constructor always leaves pDev at 0, whichever branch ran.
         pDev = 0
     End Sub
