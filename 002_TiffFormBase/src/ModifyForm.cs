@@ -47,7 +47,7 @@ namespace TiffFormBase
 			TagTypeCombo.Items.Add("LONG");
 			TagTypeCombo.Items.Add("RATIONAL");
 			// The type is set before the values because changing the combo's item runs
-			// TagTypeCombo_TextChanged, which empties both value boxes.
+			// TagTypeCombo_SelectedIndexChanged, which empties both value boxes.
 			TagTypeCombo.Text = TiffForm.tagTypeS;
 			TagValuesTextBox.Text = "";
 			RationalSecondTextBox.Text = "";
@@ -234,7 +234,7 @@ namespace TiffFormBase
 			this.TagTypeCombo.Name = "TagTypeCombo";
 			this.TagTypeCombo.Size = new System.Drawing.Size(128, 21);
 			this.TagTypeCombo.TabIndex = 13;
-			this.TagTypeCombo.SelectedIndexChanged += new System.EventHandler(this.TagTypeCombo_TextChanged);
+			this.TagTypeCombo.SelectedIndexChanged += new System.EventHandler(this.TagTypeCombo_SelectedIndexChanged);
 			// 
 			// ModifyForm
 			// 
@@ -342,25 +342,25 @@ namespace TiffFormBase
 		{
 			// Type codes follow the combo order, BYTE 1 to RATIONAL 5, and are passed to the
 			// control as the tag type; an unmatched name keeps 1.
-			int addW = 1;
+			int tmpType = (int)TiffForm.TiffFieldType.TIFF_BYTE;
             if (!TagIDTextBox.Text.Equals("") && !TagValuesTextBox.Text.Equals(""))
             {
 				switch(TagTypeCombo.Text)
 				{
 					case "BYTE":
-						addW = 1;
+						tmpType = (int)TiffForm.TiffFieldType.TIFF_BYTE;
 						break;
 					case "ASCII":
-						addW = 2;
+						tmpType = (int)TiffForm.TiffFieldType.TIFF_ASCII;
 						break;
 					case "SHORT":
-						addW = 3;
+						tmpType = (int)TiffForm.TiffFieldType.TIFF_SHORT;
 						break;
 					case "LONG":
-						addW = 4;
+						tmpType = (int)TiffForm.TiffFieldType.TIFF_LONG;
 						break;
 					case "RATIONAL":
-						addW = 5;
+						tmpType = (int)TiffForm.TiffFieldType.TIFF_RATIONAL;
 						break;
 					default: 
 						break;
@@ -368,16 +368,16 @@ namespace TiffFormBase
 				long[] tagValues;
 				// The count is of the lines that hold a value, so blank lines are passed over.
 				string[] lines = Array.FindAll(TagValuesTextBox.Lines, line => line != "");
-				if(addW == 5)
+				if(tmpType == (int)TiffForm.TiffFieldType.TIFF_RATIONAL)
 					tagValues = new long[2*Convert.ToInt64(TagCountTextBox.Text)];
 				else
 					tagValues = new long[Convert.ToInt64(TagCountTextBox.Text)];
-				switch(addW)
+				switch(tmpType)
 				{
 					// ASCII fills no array; its text is written whole by AddStringTag below.
-					case 2:
-					case 5:
-						if(addW == 5){
+					case (int)TiffForm.TiffFieldType.TIFF_ASCII:
+					case (int)TiffForm.TiffFieldType.TIFF_RATIONAL:
+						if(tmpType == (int)TiffForm.TiffFieldType.TIFF_RATIONAL){
 							// Pairs are stored interleaved, and a missing or empty second line
 							// becomes 0. First lines "3" and "5" with second line "4" give 3, 4,
 							// 5, 0.
@@ -408,11 +408,11 @@ namespace TiffFormBase
 
 				// Perform change
 				if(res == DialogResult.OK){
-					if(addW != 2){
+					if(tmpType != (int)TiffForm.TiffFieldType.TIFF_ASCII){
 						// success keeps only the result of the last AddNumericTagValue call.
 						BITiff1.CreateTagArray(tagValues.Length);
 						for(int i=0;i<tagValues.Length;i++)
-							success = BITiff1.AddNumericTagValue(TiffForm.fileName, (short)(TiffForm.imageNumber-1), Convert.ToInt32(TagIDTextBox.Text), (short)(addW), (int)tagValues[i]);
+							success = BITiff1.AddNumericTagValue(TiffForm.fileName, (short)(TiffForm.imageNumber-1), Convert.ToInt32(TagIDTextBox.Text), (short)tmpType, (int)tagValues[i]);
 						BITiff1.DestroyTagArray();
 					}else
 						success = BITiff1.AddStringTag(TiffForm.fileName, (short)(TiffForm.imageNumber-1), Convert.ToInt32(TagIDTextBox.Text), TagValuesTextBox.Text);
@@ -449,7 +449,7 @@ namespace TiffFormBase
 			}
 		}
 
-		private void TagTypeCombo_TextChanged(object sender, System.EventArgs e)
+		private void TagTypeCombo_SelectedIndexChanged(object sender, System.EventArgs e)
 		{
 			// A type change discards entered values, since they were checked against the previous
 			// type.

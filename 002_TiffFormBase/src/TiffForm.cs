@@ -471,14 +471,14 @@ namespace TiffFormBase
 				
 				label3.Hide();
 
-				short setlitteleendian = BITiff1.GetByteOrder(fileName);
+				short byteOrder = BITiff1.GetByteOrder(fileName);
 				// These are the TIFF header byte-order marks "II" and "MM"; any other value means
 				// the header was not recognised.
-				if (setlitteleendian == 0x4949)
+				if (byteOrder == 0x4949)
 				{
 					ByteOrderLabel.Text="Byte order: INTEL (low-high)";
 				}
-				else if (setlitteleendian == 0x4D4D)
+				else if (byteOrder == 0x4D4D)
 				{
 					ByteOrderLabel.Text= "Byte order: MOTOROLA (high-low)";
 				}
@@ -528,9 +528,7 @@ namespace TiffFormBase
 					
                     ListViewItem listitem;
 
-					int numbertag=tagID;
-					
-					listitem = new ListViewItem(numbertag.ToString(),1);
+					listitem = new ListViewItem(tagID.ToString(),1);
 					
 					listitem.SubItems.Add(tagName);
 					listitem.SubItems.Add(tagTypeS);
@@ -558,7 +556,7 @@ namespace TiffFormBase
 		{
 			switch(tagType)
 			{
-				case 1:
+				case (int)TiffFieldType.TIFF_BYTE:
 					tagTypeS = "BYTE";
 					if (tagDataCount>1)
 					{
@@ -579,19 +577,18 @@ namespace TiffFormBase
 						else
 						{
 							// A count of 1 or less is read with the single-value call.
-							int tgvl = BITiff1.GetNumericTag(fileName, (short)(imageNumber-1), tagID);
-							tagValue = tgvl.ToString();
+							tagValue = BITiff1.GetNumericTag(fileName, (short)(imageNumber-1), tagID).ToString();
 
 						}
 					break;
-				case 2:
+				case (int)TiffFieldType.TIFF_ASCII:
 					tagTypeS = "ASCII";
 					tagValue = BITiff1.GetStringTag(fileName, (short)(imageNumber-1), tagID);
 					// For ASCII the count column shows the length of the returned string, not the
 					// count stored in the file.
 					tagDataCount = tagValue.Length;
 					break;
-				case 3:
+				case (int)TiffFieldType.TIFF_SHORT:
 					tagTypeS = "SHORT";
 					if (tagDataCount>1)
 					{
@@ -610,11 +607,10 @@ namespace TiffFormBase
 					}
 					else
 					{
-						int tgvl = BITiff1.GetNumericTag(fileName, (short)(imageNumber-1), tagID);
-						tagValue = tgvl.ToString();
+						tagValue = BITiff1.GetNumericTag(fileName, (short)(imageNumber-1), tagID).ToString();
 					}
 					break;
-				case 4:
+				case (int)TiffFieldType.TIFF_LONG:
 					tagTypeS = "LONG";
 					if (tagDataCount>1)
 					{
@@ -633,11 +629,10 @@ namespace TiffFormBase
 					}
 						else
 						{
-							int tgvl = BITiff1.GetNumericTag(fileName, (short)(imageNumber-1), tagID);
-							tagValue = tgvl.ToString();
+							tagValue = BITiff1.GetNumericTag(fileName, (short)(imageNumber-1), tagID).ToString();
 						}
 					break;
-				case 5:
+				case (int)TiffFieldType.TIFF_RATIONAL:
 					tagTypeS = "RATIONAL";
 					// Each RATIONAL is two numbers, numerator and denominator, so the loop walks
 					// 2*count entries and joins each pair with " : ". One rational 72/1 gives "72
@@ -707,19 +702,19 @@ namespace TiffFormBase
 			switch(tagTypeS)
 			{
 				case "BYTE":
-					tagType = 1;
+					tagType = (int)TiffFieldType.TIFF_BYTE;
 					break;
 				case "ASCII":
-					tagType = 2;
+					tagType = (int)TiffFieldType.TIFF_ASCII;
 					break;
 				case "SHORT":
-					tagType = 3;
+					tagType = (int)TiffFieldType.TIFF_SHORT;
 					break;
 				case "LONG":
-					tagType = 4;
+					tagType = (int)TiffFieldType.TIFF_LONG;
 					break;
 				case "RATIONAL":
-					tagType = 5;
+					tagType = (int)TiffFieldType.TIFF_RATIONAL;
 					break;
 				default:
 					tagType = 0;
@@ -727,13 +722,9 @@ namespace TiffFormBase
 			}
 			tagDataCount =  Convert.ToInt32(Item.SubItems[3].Text);
 			tagValue = Item.SubItems[4].Text;		
-			while(true)
-			{
-				FullInfoForm ininform = new FullInfoForm();
-				ininform.ShowDialog();
-				ininform.Dispose();
-				break;
-			}
+			FullInfoForm fullInfoForm = new FullInfoForm();
+			fullInfoForm.ShowDialog();
+			fullInfoForm.Dispose();
 		}
 
 		private void trackBar1_Scroll(object sender, System.EventArgs e)
@@ -751,13 +742,9 @@ namespace TiffFormBase
 
 		private void AddButton_Click(object sender, System.EventArgs e)
 		{
-			while (true)
-			{
-				AddForm addform = new AddForm();
-				addform.ShowDialog();
-				addform.Dispose();
-				break;
-			}
+			AddForm addform = new AddForm();
+			addform.ShowDialog();
+			addform.Dispose();
 			ShowTags();
 		}
 
@@ -775,8 +762,8 @@ namespace TiffFormBase
 			{
 				// DeleteTag returns false when the library refuses the tag; the list is reloaded
 				// in both cases.
-				bool Scn = BITiff1.DeleteTag(fileName, (short)(imageNumber-1), tagID);
-				if (Scn == true)
+				bool deleted = BITiff1.DeleteTag(fileName, (short)(imageNumber-1), tagID);
+				if (deleted == true)
 				{
 					MessageBox.Show("The tag is deleted successful", "TIFF Tag C# Sample");
 				}
@@ -817,19 +804,19 @@ namespace TiffFormBase
 			switch(tagTypeS)
 			{
 				case "BYTE":
-					tagType = 1;
+					tagType = (int)TiffFieldType.TIFF_BYTE;
 					break;
 				case "ASCII":
-					tagType = 2;
+					tagType = (int)TiffFieldType.TIFF_ASCII;
 					break;
 				case "SHORT":
-					tagType = 3;
+					tagType = (int)TiffFieldType.TIFF_SHORT;
 					break;
 				case "LONG":
-					tagType = 4;
+					tagType = (int)TiffFieldType.TIFF_LONG;
 					break;
 				case "RATIONAL":
-					tagType = 5;
+					tagType = (int)TiffFieldType.TIFF_RATIONAL;
 					break;
 				default:
 					tagType = 0;
@@ -838,13 +825,9 @@ namespace TiffFormBase
 			tagDataCount =  Convert.ToInt32(Item.SubItems[3].Text);
 			tagValue = Item.SubItems[4].Text;		
 
-			while(true)
-			{
-				ModifyForm modform = new ModifyForm();
-				modform.ShowDialog();
-				modform.Dispose();
-				break;
-			}
+			ModifyForm modform = new ModifyForm();
+			modform.ShowDialog();
+			modform.Dispose();
 			// Reload so the list reflects the file as it stands after the dialog closes.
 			ShowTags();
 		}
