@@ -427,26 +427,26 @@ namespace TwainSample
 			// current File Format that the user has selected.
 			switch (m_ImageFormat)
 			{
-				case 0: // Interleaved TIFF
-				case 6: // Separate TIFF
+				case TwainConstants.TWFF_TIFF:
+				case TwainConstants.TWFF_TIFFMULTI:
 					dlg.Filter = "TIFF File Format (*.TIF)|*.TIF|" +
 						"All Files (*.*)|*.*";
 					dlg.DefaultExt = "tif";
 					break;
 
-				case 2: // Bitmap
+				case TwainConstants.TWFF_BMP:
 					dlg.Filter = "Bitmap File Format (*.BMP)|*.BMP|" +
 						"All Files (*.*)|*.*";
 					dlg.DefaultExt = "bmp";
 					break;
 
-				case 4: // JPEG
+				case TwainConstants.TWFF_JPEG:
 					dlg.Filter = "JPEG File Format (*.JPG)|*.JPG|" +
 						"All Files (*.*)|*.*";
 					dlg.DefaultExt = "jpg";
 					break;
 
-				case 7: // PNG
+				case TwainConstants.TWFF_PNG:
 					dlg.Filter = "PNG File Format (*.PNG)|*.PNG|" +
 						"All Files (*.*)|*.*";
 					dlg.DefaultExt = "png";
