@@ -82,15 +82,15 @@ Public Class AnnoDoc
                 CurrentView.m_nCurrentImage = 0
                 objTiff = Nothing
             Case FormatType.RAW
-                Dim NewCCittFSU As FormCCITT
-                NewCCittFSU = New FormCCITT
-                If (NewCCittFSU.ShowDialog() = DialogResult.OK) Then
+                Dim dlgCcitt As FormCCITT
+                dlgCcitt = New FormCCITT
+                If (dlgCcitt.ShowDialog() = DialogResult.OK) Then
                     Dim newCcittParam As FormCCITTParam
                     newCcittParam = New FormCCITTParam
                     If (newCcittParam.ShowDialog() = DialogResult.OK) Then
                         Dim objRaw As Object
                         objRaw = CreateObject("BITIFF.BITiffCtrl.1")
-                        m_hDib = objRaw.DecodeCcittImageFrom(fileName, NewCCittFSU.nCompType, newCcittParam.loffset, newCcittParam.lWidth, newCcittParam.lHeight, newCcittParam.nBitOrder, newCcittParam.nByteOrder)
+                        m_hDib = objRaw.DecodeCcittImageFrom(fileName, dlgCcitt.nCompType, newCcittParam.loffset, newCcittParam.lWidth, newCcittParam.lHeight, newCcittParam.nBitOrder, newCcittParam.nByteOrder)
                         objRaw = Nothing
                         CurrentView.m_nNumOfPages = 1
                         CurrentView.m_ImageType = ImageType.RAW
@@ -98,22 +98,22 @@ Public Class AnnoDoc
                     End If
                 End If
             Case FormatType.ICA
-                Dim myICCITTFSU As FormIBMMMR
-                myICCITTFSU = New FormIBMMMR
-                If (myICCITTFSU.ShowDialog() = DialogResult.OK) Then
+                Dim dlgMmr As FormIBMMMR
+                dlgMmr = New FormIBMMMR
+                If (dlgMmr.ShowDialog() = DialogResult.OK) Then
                     Dim objIcaRaw As Object
                     objIcaRaw = CreateObject("BITIFF.BITiffCtrl.1")
-                    If (0 = myICCITTFSU.nCompType) Then
+                    If (0 = dlgMmr.nCompType) Then
                         Dim newMyCcittParam As FormCCITTParam
                         newMyCcittParam = New FormCCITTParam
                         If (newMyCcittParam.ShowDialog() = DialogResult.OK) Then
-                            m_hDib = objIcaRaw.DecodeMMRImage(fileName, myICCITTFSU.nCompType, newMyCcittParam.loffset, newMyCcittParam.lWidth, newMyCcittParam.lHeight, newMyCcittParam.nBitOrder, newMyCcittParam.nByteOrder)
+                            m_hDib = objIcaRaw.DecodeMMRImage(fileName, dlgMmr.nCompType, newMyCcittParam.loffset, newMyCcittParam.lWidth, newMyCcittParam.lHeight, newMyCcittParam.nBitOrder, newMyCcittParam.nByteOrder)
                             CurrentView.m_nNumOfPages = 1
                             CurrentView.m_ImageType = ImageType.MMR
                             CurrentView.m_nCurrentImage = 0
                         End If
                     Else
-                        m_hDib = objIcaRaw.DecodeMMRImage(fileName, myICCITTFSU.nCompType, 0, 0, 0, 0, 0)
+                        m_hDib = objIcaRaw.DecodeMMRImage(fileName, dlgMmr.nCompType, 0, 0, 0, 0, 0)
                         CurrentView.m_nNumOfPages = 1
                         CurrentView.m_ImageType = ImageType.MMR
                         CurrentView.m_nCurrentImage = 0
