@@ -29,7 +29,8 @@ Public Class AnnoDoc
     Public Sub OpenDocument(ByVal fileName As String, ByVal format As Int32)
         szFileName = fileName
         ' Formats 1, 2 (all image formats, all files) and UNDEFINED are resolved from the file
-        ' extension. If that also gives UNDEFINED, no case below matches, m_hDib keeps its current value, and the view is closed.
+        ' extension. If that also gives UNDEFINED, no case below matches, m_hDib keeps its current
+        ' value, and the view is closed.
         If ((format = 1) Or (format = 2) Or (format = FormatType.UNDEFINED)) Then
             format = SearchFileFormat(fileName)
         End If
